@@ -8,11 +8,6 @@ Imports System.Text
 Partial Public Class Config
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>Sleeps a Thread</summary>
-    <DllImport("kernel32.dll", SetLastError:=True)> _
-    Private Shared Sub Sleep(ByVal dwMilliseconds As Long)
-    End Sub 'Sleeps a Thread
-
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         ListView1.Enabled = True
         btnCancel.Visible = False

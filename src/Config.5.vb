@@ -179,7 +179,7 @@ Partial Public Class Config
 
                                 If ipName = "" Then
                                     Try
-                                        ipName = doNBTStat(ipnp)(0)
+                                        ipName = GetMacAddress(ipnp)(0)
 
                                     Catch ex As Exception
 
@@ -195,10 +195,10 @@ Partial Public Class Config
                                 Try
                                     ' A MAC seen on an earlier row triggers a new lookup. The
                                     ' second check tests the result of the first, so GetMAC
-                                    ' runs only when the doNBTStat value is also a duplicate
+                                    ' runs only when the GetMacAddress value is also a duplicate
                                     ' or the call threw.
                                     If ary2.Contains(macAddr) Then
-                                        macAddr = doNBTStat(ipnp)(1)
+                                        macAddr = GetMacAddress(ipnp)(1)
                                     End If
                                 Catch ex As Exception
 
@@ -333,7 +333,7 @@ Partial Public Class Config
                                     Try
 
                                         Try
-                                            namepc = doNBTStat(ipstrName)(1)
+                                            namepc = GetMacAddress(ipstrName)(1)
                                         Catch ex As Exception
 
                                         Finally
@@ -384,7 +384,7 @@ Partial Public Class Config
         End Try
     End Sub
 
-    Private Shared Function IsHostAccessible(ByVal hostNameOrAddress As String) As Boolean
+    Friend Shared Function IsHostAccessible(ByVal hostNameOrAddress As String) As Boolean
         Try
             Dim Pinger As New Net.NetworkInformation.Ping()
             ' The timeout is 2000 ms. Any exception counts as unreachable.
@@ -467,6 +467,17 @@ Partial Public Class Config
 
         Return macArray
 
+    End Function
+
+    ''' <summary>
+    ''' The hardware address of ip through SendARP, as six hex pairs joined by colons;
+    ''' "00:00:00:00:00:00" when none comes back.
+    ''' </summary>
+    Public Function GetMAC(ByVal ip As String) As String
+        Dim macBytes(MAXLEN_PHYSADDR - 1) As Byte
+        Dim macLength As Integer = macBytes.Length
+        SendARP(BitConverter.ToInt32(IPAddress.Parse(ip).GetAddressBytes(), 0), 0, macBytes, macLength)
+        Return BitConverter.ToString(macBytes).Replace("-", ":")
     End Function
 
     Public Function GetPrimaryNic() As Object

@@ -4,8 +4,6 @@ Imports System.Threading
 Partial Public Class Config
     Inherits System.Windows.Forms.Form
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
-
 #Region "references to external methods"
 
     Private Sub AccessControl()
@@ -82,7 +80,7 @@ Partial Public Class Config
             endScan = endIPin.Split(".")
             scanSubnet = subnet
             ' If creating or starting the thread fails, the controls are re-enabled at once.
-            Dim resultStart As New Thread(AddressOf RunScan)
+            Dim resultStart As New Thread(AddressOf scan)
             resultStart.Start()
         Catch ex As Exception
             AccessDoneAddingItems()
@@ -267,7 +265,7 @@ Partial Public Class Config
                 StrThread = New String(8) {0, 0, 0, "bad IP", 0, 0, 0, 0, 0}
 
                 Try
-                    nbResult = doNBTStat(ip)
+                    nbResult = GetMacAddress(ip)
                 Catch
                     nbResult = New String(1) {"", ""}
                 End Try

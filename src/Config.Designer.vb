@@ -42,6 +42,7 @@ Partial Public Class Config
     Private safeMultiChecking As Boolean = False
 
     Private Declare Function GetIpNetTable Lib "Iphlpapi" (ByVal pIpNetTable As IntPtr, ByRef pdwSize As Integer, ByVal bOrder As Boolean) As Integer
+    Private Declare Function SendARP Lib "Iphlpapi" (ByVal DestIP As Integer, ByVal SrcIP As Integer, ByVal pMacAddr() As Byte, ByRef PhyAddrLen As Integer) As Integer
     Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
 
     Public Sub New()
