@@ -17,7 +17,9 @@ Partial Public Class Config
     Private sortColumn As Object = -1
     Private sortOrder As System.Windows.Forms.SortOrder = System.Windows.Forms.SortOrder.Ascending
     Public readOnce As Boolean = False
-    Private skipWrite As Boolean = False
+    ' True until fIOFillEnt has read the settings file, so that nothing rewrites the file before
+    ' it is loaded (Mono raises Shown, and with it Config_Resize, inside Config.Show).
+    Private skipWrite As Boolean = True
     Public runningThread As Boolean = False
     Private clickedCount As Integer = 0
     Private checkIndex As Object = -1

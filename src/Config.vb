@@ -88,6 +88,7 @@ Partial Public Class Config
             End If
 
             If skipWrite = False Then
+                fIOWriteEnt()
             End If
         End If
 

@@ -751,6 +751,9 @@ Public Class Form1
         Ping.Visible = False
         pinger.stopThreads()
         Config.Dispose()
+        ' Application.Exit raises this event again; Mono, unlike .NET, does not guard against the
+        ' re-entry, so the nested call returns here instead of calling Exit once more.
+        If e.CloseReason = CloseReason.ApplicationExitCall Then Return
 
         Dim closed As Boolean = False
 

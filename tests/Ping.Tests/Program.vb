@@ -1,13 +1,16 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
 ''' Runs the program's own forms on one UI thread with a message loop, as the running program
 ''' does, and starts the program the way My.Application does: by showing the default instance
-''' Form1 with a settings file written beside the executable.
+''' Form1 with a settings file written beside the executable. Default instances belong to the
+''' thread that makes them, so the program's forms are only touched inside OnUi.
 ''' </summary>
 Public Module Program
     Private host As Control
+    Private ui As Thread
     Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
     Public ReadOnly SettingsFile As String = Path.Combine(Folder, "Ping_settings2")
     Public ReadOnly StubLog As String = Environment.GetEnvironmentVariable("PING_STUB_LOG")
@@ -15,13 +18,13 @@ Public Module Program
     Public Sub OnUi(ByVal action As Action)
         If host Is Nothing Then
             Dim ready As New ManualResetEvent(False)
-            Dim ui As New Thread(Sub()
-                                     AddHandler Application.ThreadException, Sub(sender, e) Console.WriteLine(e.Exception)
-                                     host = New Control()
-                                     host.CreateControl()
-                                     ready.Set()
-                                     Application.Run()
-                                 End Sub)
+            ui = New Thread(Sub()
+                                AddHandler Application.ThreadException, Sub(sender, e) Console.WriteLine(e.Exception)
+                                host = New Control()
+                                host.CreateControl()
+                                ready.Set()
+                                Application.Run()
+                            End Sub)
             ui.SetApartmentState(ApartmentState.STA)
             ui.IsBackground = True
             ui.Start()
@@ -34,6 +37,18 @@ Public Module Program
         Dim result As T
         OnUi(Sub() result = func())
         Return result
+    End Function
+
+    ''' <summary>Clicks on the UI thread without waiting, for a click that opens a dialog.</summary>
+    Public Sub ClickLater(ByVal item As Func(Of ToolStripItem))
+        OnUi(Sub() host.BeginInvoke(New MethodInvoker(Sub() item().PerformClick())))
+    End Sub
+
+    ''' <summary>True once the program has ended every message loop (Application.Exit).</summary>
+    Public Function Exited() As Boolean
+        If Not ui.Join(10000) Then Return False
+        host = Nothing
+        Return True
     End Function
 
     ''' <summary>Waits, with the UI thread free to run, until condition holds on it.</summary>
@@ -58,40 +73,116 @@ Public Module Program
         End Get
     End Property
 
+    ''' <summary>One settings row: tick flag, index, name, address, mask, MAC, RDP port, .rdp flag, WoL port.</summary>
+    Public Function Entry(ByVal ticked As Integer, ByVal name As String, ByVal address As String, Optional ByVal mask As String = "255.255.255.255", Optional ByVal mac As String = "", Optional ByVal rdp As String = "3389", Optional ByVal wol As String = "9") As String
+        Return String.Join(",", ticked, "", name, address, mask, mac, rdp, "", wol, "")
+    End Function
+
     ''' <summary>
-    ''' Ends the running instance, writes settings (Nothing for no file), removes .rdp files and
-    ''' starts the program again.
+    ''' Ends the running instance, removes .rdp files, writes the settings (no lines for no file)
+    ''' and starts the program again.
     ''' </summary>
-    Public Sub Start(ByVal settings As String, ParamArray rdpFiles() As String)
-        OnUi(Sub()
-                 If Global.Ping.My.MyProject.Forms.m_Form1 IsNot Nothing Then
-                     Form1.Timer1.Change(-1, -1)
-                     Form1.pinger.stopThreads()
-                     Config.AddEntries.Dispose()
-                     Config.Dispose()
-                     Global.Ping.My.MyProject.Forms.Form1 = Nothing
-                 End If
-             End Sub)
-        For Each file As String In Directory.GetFiles(Folder, "*.rdp")
+    Public Sub Start(ByVal ParamArray lines() As String)
+        StartWithRdp({}, lines)
+    End Sub
+
+    Public Sub StartWithRdp(ByVal rdpFiles() As Integer, ByVal ParamArray lines() As String)
+        If host IsNot Nothing Then
+            OnUi(Sub()
+                     If Global.Ping.My.MyProject.Forms.m_Form1 IsNot Nothing Then
+                         Form1.Timer1.Change(-1, -1)
+                         Form1.pinger.stopThreads()
+                         Form1.Ping.Visible = False
+                         For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                             If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Dispose()
+                         Next
+                         Global.Ping.My.MyProject.Forms.Form1 = Nothing
+                     End If
+                 End Sub)
+        End If
+        For Each file As String In Directory.GetFiles(Folder, "*.rdp").Concat(Directory.GetFiles(Folder, "*.csv"))
             IO.File.Delete(file)
         Next
-        For Each rdp As String In rdpFiles
-            IO.File.WriteAllText(Path.Combine(Folder, rdp & ".rdp"), "full address:s:old" & vbCrLf)
+        For Each number As Integer In rdpFiles
+            IO.File.WriteAllText(RdpFile(number), "full address:s:old:3389" & vbCrLf)
         Next
-        If settings Is Nothing Then
+        If lines.Length = 0 Then
             IO.File.Delete(SettingsFile)
         Else
-            IO.File.WriteAllText(SettingsFile, settings)
+            IO.File.WriteAllText(SettingsFile, String.Join(vbCrLf, lines))
         End If
-        If StubLog IsNot Nothing Then IO.File.WriteAllText(StubLog, "")
+        IO.File.WriteAllText(StubLog, "")
         OnUi(Sub() Form1.Show())
     End Sub
 
-    Public Function Rows() As String()
-        Return OnUi(Function() Config.ListView1.Items.Cast(Of ListViewItem).Select(Function(item) String.Join(",", item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray())
+    Public Function RdpFile(ByVal number As Integer) As String
+        Return Path.Combine(Folder, number & ".rdp")
     End Function
 
-    Public Function Records() As String
-        Return IO.File.ReadAllText(StubLog)
+    Public Function Settings() As String()
+        Return IO.File.ReadAllLines(SettingsFile)
+    End Function
+
+    ''' <summary>The list as the window shows it: one line a row, its cells joined by commas.</summary>
+    Public Function Rows() As String()
+        Return OnUi(Function() Config.ListView1.Items.Cast(Of ListViewItem).Select(Function(item) String.Join(",", item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(cell) cell.Text))).ToArray())
+    End Function
+
+    Public Function RowColour(ByVal row As Integer) As Color
+        Return OnUi(Function() Config.ListView1.Items(row).SubItems(1).BackColor)
+    End Function
+
+    Public Sub SelectRows(ByVal ParamArray rows() As Integer)
+        OnUi(Sub()
+                 Config.ListView1.SelectedItems.Clear()
+                 For Each row As Integer In rows
+                     Config.ListView1.Items(row).Selected = True
+                 Next
+             End Sub)
+    End Sub
+
+    ''' <summary>A key pressed in a control: its KeyDown, as the control raises it.</summary>
+    Public Sub Press(ByVal control As Func(Of Control), ByVal keys As Keys)
+        OnUi(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control(), {New KeyEventArgs(keys)}))
+    End Sub
+
+    Public Function IsGreen(ByVal image As Image) As Boolean
+        Dim pixel As Color = CType(image, Bitmap).GetPixel(8, 8)
+        Return pixel.G > 150 And pixel.R < 100
+    End Function
+
+    Public Function IsRed(ByVal image As Image) As Boolean
+        Dim pixel As Color = CType(image, Bitmap).GetPixel(8, 8)
+        Return pixel.R > 150 And pixel.G < 100
+    End Function
+
+    ''' <summary>Waits for an open dialog with a button of this text and clicks it, as a user would.</summary>
+    Public Sub Answer(ByVal buttonText As String)
+        Dim button As Button = Nothing
+        Dim deadline As Date = Now.AddSeconds(20)
+        While button Is Nothing And Now < deadline
+            Thread.Sleep(200)
+            For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                If form Is Nothing Then Continue For
+                button = Descendants(form).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = buttonText And b.Visible)
+                If button IsNot Nothing Then Exit For
+            Next
+        End While
+        Assert.NotNull(button)
+        button.Invoke(New MethodInvoker(AddressOf button.PerformClick))
+    End Sub
+
+    Public Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(child) {child}.Concat(Descendants(child)))
+    End Function
+
+    ''' <summary>Waits until the stand-ins have recorded a line holding text.</summary>
+    Public Function Recorded(ByVal text As String) As Boolean
+        Dim deadline As Date = Now.AddSeconds(20)
+        Do
+            If IO.File.ReadAllText(StubLog).Contains(text) Then Return True
+            Thread.Sleep(100)
+        Loop While Now < deadline
+        Return False
     End Function
 End Module
