@@ -202,7 +202,7 @@ Partial Public Class Config
                 If ListView1.Items.Item(i).SubItems.Item(7).Text = "Yes" Then
                     If selectedEnt < i Then
                         If File.Exists(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp") Then
-                            My.Computer.FileSystem.RenameFile(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp", (i & ".rdp"))
+                            My.Computer.FileSystem.RenameFile(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp", ((i + 1) & ".rdp"))
                         End If
                     Else
                         If File.Exists(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp") Then

@@ -87,6 +87,24 @@ Public Module Program
     End Sub
 
     Public Sub StartWithRdp(ByVal rdpFiles() As Integer, ByVal ParamArray lines() As String)
+        [Stop]()
+        For Each file As String In Directory.GetFiles(Folder, "*.rdp").Concat(Directory.GetFiles(Folder, "*.csv"))
+            IO.File.Delete(file)
+        Next
+        For Each number As Integer In rdpFiles
+            IO.File.WriteAllText(RdpFile(number), "full address:s:" & number & vbCrLf)
+        Next
+        If lines.Length = 0 Then
+            IO.File.Delete(SettingsFile)
+        Else
+            IO.File.WriteAllText(SettingsFile, String.Join(vbCrLf, lines))
+        End If
+        IO.File.WriteAllText(StubLog, "")
+        OnUi(Sub() Form1.Show())
+    End Sub
+
+    ''' <summary>Ends the instance of the program that runs in this process, if any.</summary>
+    Public Sub [Stop]()
         If host IsNot Nothing Then
             OnUi(Sub()
                      If Global.Ping.My.MyProject.Forms.m_Form1 IsNot Nothing Then
@@ -100,19 +118,6 @@ Public Module Program
                      End If
                  End Sub)
         End If
-        For Each file As String In Directory.GetFiles(Folder, "*.rdp").Concat(Directory.GetFiles(Folder, "*.csv"))
-            IO.File.Delete(file)
-        Next
-        For Each number As Integer In rdpFiles
-            IO.File.WriteAllText(RdpFile(number), "full address:s:old:3389" & vbCrLf)
-        Next
-        If lines.Length = 0 Then
-            IO.File.Delete(SettingsFile)
-        Else
-            IO.File.WriteAllText(SettingsFile, String.Join(vbCrLf, lines))
-        End If
-        IO.File.WriteAllText(StubLog, "")
-        OnUi(Sub() Form1.Show())
     End Sub
 
     Public Function RdpFile(ByVal number As Integer) As String
@@ -139,6 +144,11 @@ Public Module Program
                      Config.ListView1.Items(row).Selected = True
                  Next
              End Sub)
+    End Sub
+
+    ''' <summary>Raises a control's own event through its protected On... method.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal args As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
     End Sub
 
     ''' <summary>A key pressed in a control: its KeyDown, as the control raises it.</summary>
@@ -170,6 +180,22 @@ Public Module Program
         End While
         Assert.NotNull(button)
         button.Invoke(New MethodInvoker(AddressOf button.PerformClick))
+    End Sub
+
+    ''' <summary>Types path into an open file dialog's File name box and clicks its button.</summary>
+    Public Sub AnswerFileDialog(ByVal path As String, ByVal buttonText As String)
+        Dim dialog As Form = Nothing
+        Dim deadline As Date = Now.AddSeconds(20)
+        While dialog Is Nothing And Now < deadline
+            Thread.Sleep(200)
+            dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f IsNot Nothing AndAlso Descendants(f).OfType(Of Label).Any(Function(l) l.Text = "File name:"))
+        End While
+        Assert.NotNull(dialog)
+        dialog.Invoke(New MethodInvoker(Sub()
+                                             Dim label As Label = Descendants(dialog).OfType(Of Label).First(Function(l) l.Text = "File name:")
+                                             Descendants(dialog).OfType(Of ComboBox).OrderBy(Function(box) Math.Abs(box.Top - label.Top)).First().Text = path
+                                             Descendants(dialog).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = buttonText).PerformClick()
+                                         End Sub))
     End Sub
 
     Public Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
