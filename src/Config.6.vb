@@ -18,8 +18,9 @@ Partial Public Class Config
                     For i As Integer = 0 To ListView1.Items.Count - 1
                         ' A row counts as a duplicate when its address and hardware address
                         ' columns both contain the new values. StrThread must be set before this
-                        ' runs, and any failure skips the row.
-                        If ListView1.Items(i).SubItems(3).ToString.ToLower.Contains(StrThread(3).ToLower) And ListView1.Items(i).SubItems(5).ToString.ToLower.Contains(StrThread(5).ToLower) Then
+                        ' runs, and any failure skips the row. The cells' Text is compared, since Mono's
+                        ' ListViewSubItem.ToString leaves the text out.
+                        If ListView1.Items(i).SubItems(3).Text.ToLower.Contains(StrThread(3).ToLower) And ListView1.Items(i).SubItems(5).Text.ToLower.Contains(StrThread(5).ToLower) Then
                             add = False
                         End If
                     Next
