@@ -144,9 +144,9 @@ Partial Public Class Config
                     line = oRead.ReadLine
                     setting = line.ToString().Split(",")
                     ' A row with three fields fewer than the columns gets an unchecked flag and an
-                    ' empty index put in front, and one empty field added at the end.
+                    ' empty index put in front, which makes it a row one field short, read below.
                     If setting.Length = ListView1.Columns.Count - 3 Then
-                        line = "0,," & line & ","
+                        line = "0,," & line
                         setting = line.ToString().Split(",")
                     End If
                     ' A row with one field fewer than the columns gets a wake port of 9 and a
