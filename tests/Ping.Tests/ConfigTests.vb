@@ -65,6 +65,23 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
+    Public Sub C4_CheckSelectedUncheckSelectedAndSendToTop()
+        StartWithRdp({3}, Header, Entry(0, "one", "10.77.0.2"), Entry(0, "two", "10.77.0.3"), Entry(0, "three", "10.77.0.9"))
+        SelectRows(0, 2)
+        OnUi(Sub() Config.SendToTopToolStripMenuItem.PerformClick())
+        Assert.Equal({True, False, True}, OnUi(Function() Config.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Checked).ToArray()))
+        Assert.Equal(1D, OnUi(Function() Config.NUD_Tray.Value))
+        Assert.True(WaitFor(Function() Form1.PingMenuStrip2.Available And Form1.PingMenuStrip2.Text = "three"))
+        SelectRows(0)
+        OnUi(Sub() Config.UncheckSelectedToolStripMenuItem.PerformClick())
+        Assert.False(OnUi(Function() Config.ListView1.Items(0).Checked))
+        SelectRows(2)
+        OnUi(Sub() Config.SendToTopToolStripMenuItem.PerformClick())
+        Assert.Equal({",1,three,10.77.0.9,255.255.255.255,,3389,Yes,9,", ",2,one,10.77.0.2,255.255.255.255,,3389,,9,", ",3,two,10.77.0.3,255.255.255.255,,3389,,9,"}, Rows())
+        Assert.Equal("full address:s:3", File.ReadAllText(RdpFile(1)).Trim())
+    End Sub
+
+    <Fact>
     Public Sub C5_ColumnClickSortsRenumbersAndMovesRdpFiles()
         StartWithRdp({1}, Header, Entry(0, "zed", "10.77.0.2"), Entry(0, "amy", "10.77.0.3"))
         OnUi(Sub() Raise(Config.ListView1, "OnColumnClick", New ColumnClickEventArgs(2)))
@@ -105,11 +122,13 @@ Public Class ConfigTests
         OnUi(Sub() Config.NumericUpDown1.Value = 7)
         OnUi(Sub() Config.AlwaysOnTopToolStripMenuItem.PerformClick())
         OnUi(Sub() Raise(Config.HideLowerPanelToolStripMenuItem, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
-        Assert.Equal({"0", "7", "0", "1", "1"}, Settings()(0).Split(","c).Take(5).ToArray())
+        Assert.False(OnUi(Function() Config.Panel1.Visible))
+        OnUi(Sub() Config.ConigOnOpenToolStripMenuItem.PerformClick())
+        Assert.Equal({"0", "7", "1", "1", "1"}, Settings()(0).Split(","c).Take(5).ToArray())
         Start(Settings())
         Assert.Equal(7D, OnUi(Function() Config.NumericUpDown1.Value))
         Assert.Equal(7000, OnUi(Function() Form1.getTimerInterval()))
-        Assert.True(OnUi(Function() Config.TopMost And Not Config.Panel1.Visible))
+        Assert.True(OnUi(Function() Config.TopMost And Config.HideLowerPanelToolStripMenuItem.Checked And Not Config.Visible))
     End Sub
 
     <Fact>
