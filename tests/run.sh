@@ -35,5 +35,5 @@ printf '127.0.0.1 localhost\n10.77.0.2 hostone\n10.77.0.3 hosttwo\n' > /etc/netn
 export MONO_IOMAP=all LD_LIBRARY_PATH="$root/stubs" PATH="$root/stubs:$PATH"
 export PING_STUB_LOG=${PING_STUB_LOG:-$(mktemp)}
 bin="$root/tests/Ping.Tests/bin/Debug/net48"
-ip netns exec pingtest xvfb-run -a -s "-screen 0 1024x768x24" \
-    mono "$bin/xunit.console.exe" "$bin/Ping.Tests.dll" -noappdomain -parallel none "$@"
+ip netns exec pingtest timeout 1200 xvfb-run -a -s "-screen 0 1024x768x24" \
+    mono --debug "$bin/xunit.console.exe" "$bin/Ping.Tests.dll" -noappdomain -parallel none "$@"

@@ -49,6 +49,10 @@ Public Class ConfigTests
         Assert.Equal({",1,two,10.77.0.3,255.255.255.255,,3389,,9,", ",2,three,10.77.0.9,255.255.255.255,,3389,Yes,9,"}, Rows())
         Assert.False(File.Exists(RdpFile(1)))
         Assert.Equal("full address:s:3", File.ReadAllText(RdpFile(2)).Trim())
+        SelectRows(0, 1)
+        OnUi(Sub() Config.RemoveToolStripMenuItem.PerformClick())
+        Assert.Empty(Rows())
+        Assert.False(File.Exists(RdpFile(2)))
     End Sub
 
     <Fact>

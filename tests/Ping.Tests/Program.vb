@@ -44,11 +44,15 @@ Public Module Program
         OnUi(Sub() host.BeginInvoke(New MethodInvoker(Sub() item().PerformClick())))
     End Sub
 
-    ''' <summary>True once the program has ended every message loop (Application.Exit).</summary>
+    ''' <summary>True once the program has ended (its main form closed by Application.Exit).</summary>
     Public Function Exited() As Boolean
-        If Not ui.Join(10000) Then Return False
-        host = Nothing
-        Return True
+        If ui.Join(5000) Then
+            host = Nothing
+            Return True
+        End If
+        ' Mono ends the message loop only on the first Application.Exit of a process; after that
+        ' the closed main form tells that the program has ended.
+        Return OnUi(Function() Global.Ping.My.MyProject.Forms.m_Form1.IsDisposed)
     End Function
 
     ''' <summary>Waits, with the UI thread free to run, until condition holds on it.</summary>
@@ -107,10 +111,11 @@ Public Module Program
     Public Sub [Stop]()
         If host IsNot Nothing Then
             OnUi(Sub()
-                     If Global.Ping.My.MyProject.Forms.m_Form1 IsNot Nothing Then
-                         Form1.Timer1.Change(-1, -1)
-                         Form1.pinger.stopThreads()
-                         Form1.Ping.Visible = False
+                     Dim running As Global.Ping.Form1 = Global.Ping.My.MyProject.Forms.m_Form1
+                     If running IsNot Nothing Then
+                         running.Timer1.Change(-1, -1)
+                         running.pinger.stopThreads()
+                         running.Ping.Visible = False
                          For Each form As Form In Application.OpenForms.Cast(Of Form).ToArray()
                              If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Dispose()
                          Next

@@ -80,6 +80,15 @@ Public Class TrayTests
     End Sub
 
     <Fact>
+    Public Sub T7_ConfigLocalShutdownSavesEntriesAndEndsProgram()
+        Start("0,5,0,0,0,700,400", Entry(0, "one", "10.77.0.2"))
+        OnUi(Sub() Config.ShutdownToolStripMenuItem1.PerformClick())
+        Assert.True(Recorded("shutdown.exe -t 00 -s"))
+        Assert.True(Exited())
+        Assert.Equal(Entry(0, "one", "10.77.0.2"), Settings()(1))
+    End Sub
+
+    <Fact>
     Public Sub T8_DoubleClickOnTrayIconShowsConfig()
         Start("0,5,1,0,0,700,400", Entry(0, "one", "10.77.0.2"))
         Assert.False(OnUi(Function() Config.Visible))
