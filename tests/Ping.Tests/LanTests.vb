@@ -1,26 +1,9 @@
-Imports System.IO
-Imports System.Net.Sockets
-
 ''' <summary>
 ''' Runs inside the test command's network namespace, whose only neighbours are the test hosts
 ''' hostone (10.77.0.2, the gateway) and hosttwo (10.77.0.3).
 ''' </summary>
 Public Class LanTests
     Private Const Header As String = "0,5,0,0,0,700,400"
-
-    ''' <summary>The test hosts' hardware addresses, after making the kernel resolve them.</summary>
-    Private Function Neighbour(ByVal address As String) As String
-        Using probe As New UdpClient()
-            probe.Send({0}, 1, address, 9)
-        End Using
-        Dim mac As String = Nothing
-        Dim deadline As Date = Now.AddSeconds(5)
-        While mac Is Nothing And Now < deadline
-            Threading.Thread.Sleep(100)
-            mac = File.ReadAllLines("/proc/net/arp").Skip(1).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(f) f(0) = address And f(2) = "0x2").Select(Function(f) f(3).ToUpper()).FirstOrDefault()
-        End While
-        Return mac
-    End Function
 
     <Fact>
     Public Sub C13_AddFromArpAddsNamedNeighboursNotInTheListYet()

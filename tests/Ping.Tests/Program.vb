@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Net.Sockets
 Imports System.Threading
 
 ''' <summary>
@@ -158,7 +159,7 @@ Public Module Program
 
     ''' <summary>A key pressed in a control: its KeyDown, as the control raises it.</summary>
     Public Sub Press(ByVal control As Func(Of Control), ByVal keys As Keys)
-        OnUi(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control(), {New KeyEventArgs(keys)}))
+        OnUi(Sub() Raise(control(), "OnKeyDown", New KeyEventArgs(keys)))
     End Sub
 
     Public Function IsGreen(ByVal image As Image) As Boolean
@@ -215,5 +216,19 @@ Public Module Program
             Thread.Sleep(100)
         Loop While Now < deadline
         Return False
+    End Function
+
+    ''' <summary>A test host's hardware address, after making the kernel resolve it.</summary>
+    Public Function Neighbour(ByVal address As String) As String
+        Using probe As New UdpClient()
+            probe.Send({0}, 1, address, 9)
+        End Using
+        Dim mac As String = Nothing
+        Dim deadline As Date = Now.AddSeconds(5)
+        While mac Is Nothing And Now < deadline
+            Thread.Sleep(100)
+            mac = File.ReadAllLines("/proc/net/arp").Skip(1).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).Where(Function(f) f(0) = address And f(2) = "0x2").Select(Function(f) f(3).ToUpper()).FirstOrDefault()
+        End While
+        Return mac
     End Function
 End Module

@@ -93,9 +93,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub GetMacAddressReadsNameAndAddressFromNbtstatAndNothingForASilentHost()
-        Using probe As New UdpClient()
-            probe.Send({0}, 1, "10.77.0.3", 9)
-        End Using
+        Neighbour("10.77.0.3")
         Start(Header)
         Dim answer() As String = OnUi(Function() Config.GetMacAddress("10.77.0.3"))
         Assert.Equal("HOSTTWO", answer(0))

@@ -92,7 +92,7 @@ Public Class TrayTests
     Public Sub T8_DoubleClickOnTrayIconShowsConfig()
         Start("0,5,1,0,0,700,400", Entry(0, "one", "10.77.0.2"))
         Assert.False(OnUi(Function() Config.Visible))
-        OnUi(Sub() GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Form1.Ping, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)}))
+        OnUi(Sub() Raise(Form1.Ping, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
         Assert.True(OnUi(Function() Config.Visible))
     End Sub
 End Class
