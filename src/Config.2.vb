@@ -127,7 +127,7 @@ Partial Public Class Config
                             waitWrite = True
                         Catch ex As Exception
                             Try
-                                tempArr = {setting(0), setting(1), 1, 0, 0, 593, 370}
+                                tempArr = {setting(0), 5, 1, 0, 0, 593, 370}
                                 setting = tempArr
                             Catch ex2 As Exception
                                 tempArr = {setting(0), 5, 1, 0, 0, 593, 370}
@@ -258,6 +258,7 @@ Partial Public Class Config
                 End If
             End If
         Catch ex As Exception
+            currentWriting = False
             Return newList
         End Try
         currentWriting = False
@@ -494,9 +495,9 @@ Partial Public Class Config
                     textF = System.IO.File.ReadAllLines(Application.StartupPath & "\" & (selectedEnt + 1).ToString & ".rdp")
                     For i As Integer = 0 To (textF.Length - 1)
                         ' Every "full address:s:" line in the host's .rdp file is set to the new
-                        ' address and remote desktop port.
+                        ' address and remote desktop port, 3389 when the port is left blank.
                         If textF(i).Contains("full address:s:") Then
-                            textF(i) = "full address:s:" & txtIP.Text & ":" & txtRDP.Text
+                            textF(i) = "full address:s:" & txtIP.Text & ":" & If(txtRDP.Text = "", "3389", txtRDP.Text)
                         End If
                     Next
                     System.IO.File.WriteAllLines(Application.StartupPath & "\" & (selectedEnt + 1).ToString & ".rdp", textF)

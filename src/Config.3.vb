@@ -81,7 +81,7 @@ Partial Public Class Config
                     ' file name and is left alone. Only rows marked "Yes" in column 7 have files
                     ' to move.
                     If File.Exists(Application.StartupPath & "\" & ListView1.Items(j).SubItems(1).Text & ".rdp") And Not (j + 1 = CDbl(ListView1.Items(j).SubItems(1).Text)) Then
-                        If File.Exists("temp" & ListView1.Items(j).SubItems(1).Text & ".rdp") Then File.Delete("temp" & ListView1.Items(j).SubItems(1).Text & ".rdp")
+                        If File.Exists(Application.StartupPath & "\temp" & ListView1.Items(j).SubItems(1).Text & ".rdp") Then File.Delete(Application.StartupPath & "\temp" & ListView1.Items(j).SubItems(1).Text & ".rdp")
                         My.Computer.FileSystem.RenameFile(Application.StartupPath & "\" & ListView1.Items(j).SubItems(1).Text & ".rdp", "temp" & ListView1.Items(j).SubItems(1).Text & ".rdp")
                     End If
                 End If
@@ -160,13 +160,13 @@ Partial Public Class Config
                 ListView1.SelectedItems.Clear()
                 skipWrite = True
                 loadingBoo = True
-                ' The clipboard is split on CR only.
+                ' The clipboard is split on CR, and the LF that follows each CR is dropped.
                 Dim lines As String() = My.Computer.Clipboard.GetText().Split(ControlChars.Cr)
                 Dim fields As String() = Nothing
                 For lineIndex As Integer = 0 To lines.Length - 1
                     ' The leading tab makes fields(0) empty, so the first clipboard field is
                     ' fields(1). That is why values(p) takes fields(p - 1).
-                    fields = (vbTab & lines(lineIndex)).Replace(vbCrLf, "").Split(ControlChars.Tab)
+                    fields = (vbTab & lines(lineIndex)).Replace(vbLf, "").Split(ControlChars.Tab)
                     ' These are the defaults for a pasted row, one per column 0 to 8. Fields the
                     ' clipboard does not supply keep them.
                     Dim values As String() = {"", CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), "", "9"}

@@ -167,8 +167,7 @@ Partial Public Class Config
         If ListView1.SelectedItems.Count > 0 Then
             Dim i As Integer = 0
             For Each item As Object In ListView1.SelectedItems
-                ' Only the first selected row's index is kept, and each removal below uses that
-                ' index.
+                ' Only the first selected row's index is kept.
                 selectedEnt = Int32.Parse((item.SubItems(1).Text)) - 1
                 Exit For
             Next
@@ -191,7 +190,7 @@ Partial Public Class Config
                 If Int32.Parse((item.SubItems(1).Text)) = NUD_Tray.Value Then
                     NUD_Tray.DownButton()
                 End If
-                ListView1.Items.RemoveAt(selectedEnt)
+                ListView1.Items.Remove(item)
             Next
             If ListView1.Items.Count = 0 Then
                 NUD_Tray.Value = 0

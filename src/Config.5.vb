@@ -386,14 +386,15 @@ Partial Public Class Config
 
     Friend Shared Function IsHostAccessible(ByVal hostNameOrAddress As String) As Boolean
         Try
-            Dim Pinger As New Net.NetworkInformation.Ping()
-            ' The timeout is 2000 ms. Any exception counts as unreachable.
-            Dim myPingReply As Net.NetworkInformation.PingReply = Pinger.Send(hostNameOrAddress, 2000)
-            If myPingReply.Status = Net.NetworkInformation.IPStatus.Success Then
-                Return True
-            Else
-                Return False
-            End If
+            Using Pinger As New Net.NetworkInformation.Ping()
+                ' The timeout is 2000 ms. Any exception counts as unreachable.
+                Dim myPingReply As Net.NetworkInformation.PingReply = Pinger.Send(hostNameOrAddress, 2000)
+                If myPingReply.Status = Net.NetworkInformation.IPStatus.Success Then
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         Catch ex As Exception
             Return False
         End Try

@@ -138,7 +138,7 @@ Partial Public Class Config
             Dim s1 As Boolean = False
             Dim s2 As Boolean = False
             Dim s3 As Boolean = False
-            Dim endAddress As String = endScan(0) & "." & endScan(1) & "." & endScan(2) & "." & endScan(3)
+            Dim endAddress As Long = ((CLng(endScan(0)) * 256 + CLng(endScan(1))) * 256 + CLng(endScan(2))) * 256 + CLng(endScan(3))
 
             Try
                 For iOne As Integer = Integer.Parse(startScanIP(0)) To 255
@@ -197,10 +197,9 @@ Partial Public Class Config
                                 AllIPs.Add(iOne.ToString & "." & iTwo.ToString & "." & iThree.ToString & "." & iFour.ToString)
                                 clsThreads(clsThreads.Count - 1).Start()
 
-                                ' The end is matched as text, so octets with leading zeros never
-                                ' match. An end that is below the start or never matched lets the
-                                ' loops run through 255.255.255.255.
-                                If iOne.ToString & "." & iTwo.ToString & "." & iThree.ToString & "." & iFour.ToString = endAddress Then breakScanLoops = True
+                                ' The end is compared as a number, so the loops stop at the first
+                                ' address at or past it; an end below the start stops at the start.
+                                If ((CLng(iOne) * 256 + iTwo) * 256 + iThree) * 256 + iFour >= endAddress Then breakScanLoops = True
                             Next
                         Next
                     Next
@@ -354,7 +353,9 @@ Partial Public Class Config
                         StrThread(6) = "3389"
                         StrThread(7) = ""
                         StrThread(8) = "9"
-                        scanResults.Add(StrThread)
+                        SyncLock scanResults
+                            scanResults.Add(StrThread)
+                        End SyncLock
 
                         ' If a second lookup gives a different hardware address, a copy with that
                         ' address is also listed. AccessControl keeps both, because the pair
@@ -366,7 +367,9 @@ Partial Public Class Config
                                     Dim s7() As String = StrThread.Clone()
                                     s7(5) = newMAC
                                     Sleep(500)
-                                    scanResults.Add(s7)
+                                    SyncLock scanResults
+                                        scanResults.Add(s7)
+                                    End SyncLock
                                 End If
                             Catch
                             End Try
@@ -435,8 +438,8 @@ Partial Public Class Config
 #End Region
 
     Private Sub AddFromARPToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddFromARPToolStripMenuItem.Click
-        runningThread = True
         If My.Computer.Network.IsAvailable = False Then Exit Sub
+        runningThread = True
         btnAdd.Enabled = False
         AddFromARPToolStripMenuItem.Enabled = False
         AddFromWorkgroupToolStripMenuItem.Enabled = False

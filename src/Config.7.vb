@@ -20,7 +20,7 @@ Partial Public Class Config
             ' temp<n>.rdp before the move, so that renaming to the new numbers cannot overwrite
             ' another row's file.
             If ListView1.Items(cnt).SubItems(7).Text = "Yes" AndAlso IO.File.Exists(Application.StartupPath & "\" & ListView1.Items(cnt).SubItems(1).Text & ".rdp") Then
-                If IO.File.Exists("temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp") Then IO.File.Delete("temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp")
+                If IO.File.Exists(Application.StartupPath & "\temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp") Then IO.File.Delete(Application.StartupPath & "\temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp")
                 ' RenameFile takes only a new file name, so the temp file stays in the startup
                 ' folder.
                 My.Computer.FileSystem.RenameFile(Application.StartupPath & "\" & ListView1.Items(cnt).SubItems(1).Text & ".rdp", "temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp")
@@ -65,7 +65,17 @@ Partial Public Class Config
             Next
 
             ' If the moved host was the tray host, the tray number follows it to its new position.
-            If NUD_Tray.Value = Integer.Parse(previousItem.SubItems(1).Text) Then NUD_Tray.Value = ListView1.Items.IndexOf(previousItem) + 1
+            ' Another tray host is found by its old number, still in column 1, and followed too.
+            If NUD_Tray.Value = Integer.Parse(previousItem.SubItems(1).Text) Then
+                NUD_Tray.Value = ListView1.Items.IndexOf(previousItem) + 1
+            ElseIf NUD_Tray.Value > 0 Then
+                For Each row As ListViewItem In ListView1.Items
+                    If row.SubItems(1).Text = NUD_Tray.Value.ToString() Then
+                        NUD_Tray.Value = row.Index + 1
+                        Exit For
+                    End If
+                Next
+            End If
             ' This puts back the checked state read before the item was removed.
             If tmpChk Then ListView1.Items(ListView1.Items.IndexOf(previousItem)).Checked = True
 
@@ -94,13 +104,18 @@ Partial Public Class Config
         If ListView1.SelectedItems.Count = 1 Then
             For cnt = 0 To ListView1.Items.Count - 1
                 If ListView1.Items(cnt).SubItems(7).Text = "Yes" AndAlso IO.File.Exists(Application.StartupPath & "\" & ListView1.Items(cnt).SubItems(1).Text & ".rdp") Then
-                    If IO.File.Exists("temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp") Then IO.File.Delete("temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp")
+                    If IO.File.Exists(Application.StartupPath & "\temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp") Then IO.File.Delete(Application.StartupPath & "\temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp")
                     My.Computer.FileSystem.RenameFile(Application.StartupPath & "\" & ListView1.Items(cnt).SubItems(1).Text & ".rdp", "temp" & ListView1.Items(cnt).SubItems(1).Text & ".rdp")
                 End If
             Next
 
             Dim o As ListViewItem = ListView1.SelectedItems(0)
-            If NUD_Tray.Value = Integer.Parse(o.SubItems(1).Text) Then NUD_Tray.Value = 1
+            If NUD_Tray.Value = Integer.Parse(o.SubItems(1).Text) Then
+                NUD_Tray.Value = 1
+            ElseIf NUD_Tray.Value > 0 And NUD_Tray.Value < Integer.Parse(o.SubItems(1).Text) Then
+                ' A tray host above the moved row moves down one row with it.
+                NUD_Tray.Value += 1
+            End If
             ListView1.SelectedItems(0).Remove()
             ListView1.Items.Insert(0, o)
 
@@ -464,6 +479,7 @@ Partial Public Class Config
                     RemoveValue(Application.ProductName)
                     RunOnStartupToolStripMenuItem.Checked = False
                 End If
+                .Close()
             End With
         Catch ex As Exception
 
@@ -477,6 +493,7 @@ Partial Public Class Config
         With strt
             .OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
             .SetValue(ApplicationName, ApplicationPath)
+            .Close()
         End With
     End Sub
 
@@ -488,6 +505,7 @@ Partial Public Class Config
             .OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
             ' Passing False means no error is raised when the value is already gone.
             .DeleteValue(ApplicationName, False)
+            .Close()
         End With
     End Sub
 

@@ -93,7 +93,7 @@ Partial Public Class Config
             End If
         End Sub
         Public Sub setValue(value As Integer)
-            Me.Value = 0
+            Me.Value = value
         End Sub
     End Class
 End Class

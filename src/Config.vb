@@ -55,6 +55,7 @@ Partial Public Class Config
                 Else
                     RunOnStartupToolStripMenuItem.Checked = False
                 End If
+                .Close()
             End With
         Catch ex As Exception
 
@@ -126,8 +127,8 @@ Partial Public Class Config
         sa(1) = (ListView1.Items.Count + 1).ToString()
         sa(2) = txtNetBios.Text
         sa(3) = txtIP.Text
-        sa(4) = txtMask.Text.Replace("-", ":")
-        sa(5) = txtMAC.Text
+        sa(4) = txtMask.Text
+        sa(5) = txtMAC.Text.Replace("-", ":")
         sa(6) = txtRDP.Text
         sa(7) = ""
         sa(8) = txtWPort.Text

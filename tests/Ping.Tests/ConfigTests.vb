@@ -23,11 +23,11 @@ Public Class ConfigTests
         OnUi(Sub() Raise(Config.ListView1, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)))
         Assert.Equal("10.77.0.2", OnUi(Function() Config.txtIP.Text))
         OnUi(Sub() Config.txtIP.Text = "10.77.0.3")
-        OnUi(Sub() Config.txtRDP.Text = "3390")
+        OnUi(Sub() Config.txtRDP.Text = "")
         Press(Function() Config.txtIP, Keys.Enter)
-        Assert.Equal({",1,one,10.77.0.3,255.255.255.255,,3390,Yes,9,"}, Rows())
-        Assert.Equal("full address:s:10.77.0.3:3390", File.ReadAllLines(RdpFile(1))(0))
-        Assert.Equal(Entry(0, "one", "10.77.0.3", rdp:="3390"), Settings()(1))
+        Assert.Equal({",1,one,10.77.0.3,255.255.255.255,,3389,Yes,9,"}, Rows())
+        Assert.Equal("full address:s:10.77.0.3:3389", File.ReadAllLines(RdpFile(1))(0))
+        Assert.Equal(Entry(0, "one", "10.77.0.3"), Settings()(1))
     End Sub
 
     <Fact>
@@ -43,16 +43,20 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub C3_DeleteKeyRemovesRowAndRdpFilesFollowTheirRows()
-        StartWithRdp({1, 3}, Header, Entry(0, "one", "10.77.0.2"), Entry(0, "two", "10.77.0.3"), Entry(0, "three", "10.77.0.9"))
+        StartWithRdp({1, 3}, Header, Entry(0, "one", "10.77.0.2"), Entry(0, "two", "10.77.0.3"), Entry(0, "three", "10.77.0.9"), Entry(0, "four", "10.77.0.4"))
         SelectRows(0)
         Press(Function() Config.ListView1, Keys.Delete)
-        Assert.Equal({",1,two,10.77.0.3,255.255.255.255,,3389,,9,", ",2,three,10.77.0.9,255.255.255.255,,3389,Yes,9,"}, Rows())
+        Assert.Equal({",1,two,10.77.0.3,255.255.255.255,,3389,,9,", ",2,three,10.77.0.9,255.255.255.255,,3389,Yes,9,", ",3,four,10.77.0.4,255.255.255.255,,3389,,9,"}, Rows())
         Assert.False(File.Exists(RdpFile(1)))
         Assert.Equal("full address:s:3", File.ReadAllText(RdpFile(2)).Trim())
-        SelectRows(0, 1)
+        SelectRows(0, 2)
+        OnUi(Sub() Config.RemoveToolStripMenuItem.PerformClick())
+        Assert.Equal({",1,three,10.77.0.9,255.255.255.255,,3389,Yes,9,"}, Rows())
+        Assert.Equal("full address:s:3", File.ReadAllText(RdpFile(1)).Trim())
+        SelectRows(0)
         OnUi(Sub() Config.RemoveToolStripMenuItem.PerformClick())
         Assert.Empty(Rows())
-        Assert.False(File.Exists(RdpFile(2)))
+        Assert.False(File.Exists(RdpFile(1)))
     End Sub
 
     <Fact>
@@ -76,18 +80,24 @@ Public Class ConfigTests
         Assert.Equal({True, False, True}, OnUi(Function() Config.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Checked).ToArray()))
         Assert.Equal(1D, OnUi(Function() Config.NUD_Tray.Value))
         Assert.True(WaitFor(Function() Form1.PingMenuStrip2.Available And Form1.PingMenuStrip2.Text = "three"))
-        SelectRows(0)
-        OnUi(Sub() Config.UncheckSelectedToolStripMenuItem.PerformClick())
-        Assert.False(OnUi(Function() Config.ListView1.Items(0).Checked))
         SelectRows(2)
         OnUi(Sub() Config.SendToTopToolStripMenuItem.PerformClick())
         Assert.Equal({",1,three,10.77.0.9,255.255.255.255,,3389,Yes,9,", ",2,one,10.77.0.2,255.255.255.255,,3389,,9,", ",3,two,10.77.0.3,255.255.255.255,,3389,,9,"}, Rows())
         Assert.Equal("full address:s:3", File.ReadAllText(RdpFile(1)).Trim())
+        Assert.Equal(2D, OnUi(Function() Config.NUD_Tray.Value))
+        SelectRows(1)
+        OnUi(Sub() Config.UncheckSelectedToolStripMenuItem.PerformClick())
+        Assert.False(OnUi(Function() Config.ListView1.Items(1).Checked))
     End Sub
 
     <Fact>
     Public Sub C5_ColumnClickSortsRenumbersAndMovesRdpFiles()
-        StartWithRdp({1}, Header, Entry(0, "zed", "10.77.0.2"), Entry(0, "amy", "10.77.0.3"))
+        StartWithRdp({1}, Header, Entry(0, "zed", "10.77.0.2"))
+        OnUi(Sub()
+                 Config.txtNetBios.Text = "amy"
+                 Config.txtIP.Text = "10.77.0.3"
+                 Config.btnAdd.PerformClick()
+             End Sub)
         OnUi(Sub() Raise(Config.ListView1, "OnColumnClick", New ColumnClickEventArgs(2)))
         Assert.Equal({",1,amy,10.77.0.3,255.255.255.255,,3389,,9,", ",2,zed,10.77.0.2,255.255.255.255,,3389,Yes,9,"}, Rows())
         Assert.Equal("full address:s:1", File.ReadAllText(RdpFile(2)).Trim())
@@ -97,7 +107,7 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub C6_DragMovesAnEntryAboveTheRowItIsDroppedOn()
-        StartWithRdp({3}, Header, Entry(0, "one", "10.77.0.2"), Entry(0, "two", "10.77.0.3"), Entry(1, "three", "10.77.0.9"))
+        StartWithRdp({3}, "2,5,0,0,0,700,400", Entry(0, "one", "10.77.0.2"), Entry(1, "two", "10.77.0.3"), Entry(1, "three", "10.77.0.9"))
         SelectRows(2)
         OnUi(Sub()
                  Dim target As Point = Config.ListView1.PointToScreen(Config.ListView1.Items(0).Bounds.Location + New Size(5, 3))
@@ -107,6 +117,7 @@ Public Class ConfigTests
         Assert.Equal({",1,three,10.77.0.9,255.255.255.255,,3389,Yes,9,", ",2,one,10.77.0.2,255.255.255.255,,3389,,9,", ",3,two,10.77.0.3,255.255.255.255,,3389,,9,"}, Rows())
         Assert.True(OnUi(Function() Config.ListView1.Items(0).Checked))
         Assert.Equal("full address:s:3", File.ReadAllText(RdpFile(1)).Trim())
+        Assert.Equal(3D, OnUi(Function() Config.NUD_Tray.Value))
     End Sub
 
     <Fact>
@@ -138,9 +149,14 @@ Public Class ConfigTests
     <Fact>
     Public Sub C16_RunOnStartupWritesAndRemovesTheRunValue()
         Start(Header)
-        Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
-        key.DeleteValue(Application.ProductName, False)
-        Dim run As Func(Of Object) = Function() key.GetValue(Application.ProductName)
+        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
+            key.DeleteValue(Application.ProductName, False)
+        End Using
+        Dim run As Func(Of Object) = Function()
+                                         Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
+                                             Return key.GetValue(Application.ProductName)
+                                         End Using
+                                     End Function
         OnUi(Sub() Config.RunOnStartupToolStripMenuItem.PerformClick())
         Assert.Equal(Application.ExecutablePath, run())
         Assert.True(OnUi(Function() Config.RunOnStartupToolStripMenuItem.Checked))
@@ -179,12 +195,12 @@ Public Class ConfigFileTests
         Start(Header, Entry(0, "one", "10.77.0.2", mac:="aa:bb:cc:dd:ee:ff"), Entry(0, "two", "10.77.0.3"))
         OnUi(Sub() Config.CopyAsTableToolStripMenuItem.PerformClick())
         Assert.Equal("Name	IP/Host	Mask	MAC	RDP #	WoL #	" & vbCrLf & "one	10.77.0.2	255.255.255.255	aa:bb:cc:dd:ee:ff	3389	9	" & vbCrLf & "two	10.77.0.3	255.255.255.255		3389	9	" & vbCrLf, OnUi(Function() Clipboard.GetText()))
-        SelectRows(0)
+        SelectRows(0, 1)
         Press(Function() Config.ListView1, Keys.Control Or Keys.C)
         Press(Function() Config.ListView1, Keys.Control Or Keys.V)
-        Assert.Equal(",3,one,10.77.0.2,255.255.255.255,aa:bb:cc:dd:ee:ff,3389,,9", Rows()(2))
+        Assert.Equal({",3,one,10.77.0.2,255.255.255.255,aa:bb:cc:dd:ee:ff,3389,,9", ",4,two,10.77.0.3,255.255.255.255,,3389,,9"}, Rows().Skip(2).ToArray())
         Press(Function() Config.ListView1, Keys.Control Or Keys.A)
-        Assert.Equal(3, OnUi(Function() Config.ListView1.SelectedItems.Count))
+        Assert.Equal(4, OnUi(Function() Config.ListView1.SelectedItems.Count))
     End Sub
 
     <Fact>

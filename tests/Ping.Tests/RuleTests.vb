@@ -29,6 +29,9 @@ Public Class RuleTests
         Assert.Equal({",1,one,10.77.0.2,255.255.255.0,aa:bb,3390,,9,", ",2,two,10.77.0.3,255.255.255.0,,3389,,9,"}, Rows())
         Assert.Equal(5D, OnUi(Function() Config.NumericUpDown1.Value))
         Assert.False(OnUi(Function() Config.Visible))
+        Start("0,abc,1,0,0,700,400", Entry(0, "one", "10.77.0.2"))
+        Assert.Equal(5D, OnUi(Function() Config.NumericUpDown1.Value))
+        Assert.Single(Rows())
     End Sub
 
     <Fact>
