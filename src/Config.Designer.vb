@@ -45,7 +45,7 @@ Partial Public Class Config
 
     Private Declare Function GetIpNetTable Lib "Iphlpapi" (ByVal pIpNetTable As IntPtr, ByRef pdwSize As Integer, ByVal bOrder As Boolean) As Integer
     Private Declare Function SendARP Lib "Iphlpapi" (ByVal DestIP As Integer, ByVal SrcIP As Integer, ByVal pMacAddr() As Byte, ByRef PhyAddrLen As Integer) As Integer
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Public Sub New()
         InitializeComponent()

@@ -11,7 +11,7 @@ Imports System.Reflection
 Public Class Form1
     Dim oRead As StreamReader
     Dim owrite As StreamWriter
-    Public Declare Function GetSystemDirectory Lib "kernel32" Alias "GetSystemDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Long) As Long
+    Public Declare Function GetSystemDirectory Lib "kernel32" Alias "GetSystemDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
     Dim sSystemRoot As String
     Dim ret As Long
     Dim MainDrive As String
@@ -19,6 +19,7 @@ Public Class Form1
     Dim aliveIMG As System.Drawing.Image
     Dim deadIMG As System.Drawing.Image
     Dim pauseIMG As System.Drawing.Image
+    Dim resumeIMG As System.Drawing.Image
     Private _deletepng, _pluspng, _icoplus, _icodel, _pause, _resume As Stream
     Private _icoplus1, _icodel1 As Icon
     Private _assembly As Assembly
@@ -35,7 +36,7 @@ Public Class Form1
     Dim results() As Boolean
     Public pinger As New PingThread
     Dim buildStart As Boolean = False
-    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Long)
+    Private Declare Sub Sleep Lib "kernel32" Alias "Sleep" (ByVal dwMilliseconds As Integer)
 
 
     'shutdown 
@@ -52,7 +53,7 @@ Public Class Form1
 #Region "Form1"
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' A Threading.Timer fires Tick on a thread-pool thread, not the UI thread. This is why
-        ' AccessControl marshals through Invoke. Due time and period both start at 5000 ms.
+        ' Tick and AccessControl marshal through Invoke. Due time and period both start at 5000 ms.
         Timer1 = New Threading.Timer(AddressOf Tick, Nothing, timerInterval, timerInterval)
         _assembly = Assembly.GetExecutingAssembly
         _deletepng = _assembly.GetManifestResourceStream("Ping.delete.png")
@@ -68,6 +69,7 @@ Public Class Form1
         aliveIMG = New System.Drawing.Bitmap(_pluspng)
         deadIMG = New System.Drawing.Bitmap(_deletepng)
         pauseIMG = New System.Drawing.Bitmap(_pause)
+        resumeIMG = New System.Drawing.Bitmap(_resume)
         Dim iLen As Integer
         ' Derives the executable name without extension. For example, StartupPath "C:\Tools" (8
         ' chars) and Location "C:\Tools\Ping.exe" give Mid from 10 = "Ping.exe", then "Ping".
@@ -117,7 +119,7 @@ Public Class Form1
 
             Catch ex As Exception
             Finally
-                oRead.Close()
+                If oRead IsNot Nothing Then oRead.Close()
             End Try
 
         Else
@@ -442,7 +444,7 @@ Public Class Form1
             InitiateSystemShutdown("\\" & fileIn(index)(3), "Ping", 2, False, False)
         Catch ex As Exception
             Shell(sSystemRoot & "\shutdown.exe -t 00 -s -m " & CleanHost(fileIn(index)(2)), AppWinStyle.Hide)
-            Shell(sSystemRoot & "\shutdown.exe -t 00 -s -m " & CleanHost(fileIn(index)(2)), AppWinStyle.Hide)
+            Shell(sSystemRoot & "\shutdown.exe -t 00 -s -m " & CleanHost(fileIn(index)(3)), AppWinStyle.Hide)
         End Try
     End Sub
     ''' <summary>
@@ -464,7 +466,7 @@ Public Class Form1
             InitiateSystemShutdown("\\" & fileIn(index)(3), "Ping", 2, False, True)
         Catch ex As Exception
             Shell(sSystemRoot & "\shutdown.exe -t 00 -r -m " & CleanHost(fileIn(index)(2)), AppWinStyle.Hide)
-            Shell(sSystemRoot & "\shutdown.exe -t 00 -r -m " & CleanHost(fileIn(index)(2)), AppWinStyle.Hide)
+            Shell(sSystemRoot & "\shutdown.exe -t 00 -r -m " & CleanHost(fileIn(index)(3)), AppWinStyle.Hide)
         End Try
     End Sub
 #End Region
@@ -549,6 +551,15 @@ Public Class Form1
     ''' image and the tray icon.
     ''' </summary>
     Public Sub Tick(ByVal sender As Object)
+        ' Called on the timer's thread, it runs itself on the UI thread and waits for it, so the
+        ' tray and Config are touched there only and one tick ends before the next starts.
+        If Me.InvokeRequired Then
+            Try
+                Me.Invoke(New TimerCallback(AddressOf Tick), sender)
+            Catch ex As Exception
+            End Try
+            Return
+        End If
         Try
 
             If PauseToolStripMenuItem.Text = "Resume" Then
@@ -709,7 +720,7 @@ Public Class Form1
     Sub PauseToolStripMenuItem_Click() Handles PauseToolStripMenuItem.Click
         If PauseToolStripMenuItem.Text = "Pause" Then
             pauseTimer()
-            PauseToolStripMenuItem.Image = New Drawing.Bitmap(_resume)
+            PauseToolStripMenuItem.Image = resumeIMG
             Config.PauseTimerToolStripMenuItem.Image = PauseToolStripMenuItem.Image
             PauseToolStripMenuItem.Text = "Resume"
             Config.PauseTimerToolStripMenuItem.Text = "Resume"

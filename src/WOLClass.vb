@@ -125,8 +125,10 @@ Public Class WOLClass
                 UDPClient.Send(byteToSend, byteToSend.Length, ipAddress, intPort)
                 UDPClient.Send(byteToSend, byteToSend.Length, strIP, intPort)
 
+                UDPClient.Close()
                 UDPClient = Nothing
             Catch ex As Exception
+                UDPClient.Close()
                 UDPClient = Nothing
             End Try
 

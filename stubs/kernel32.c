@@ -9,15 +9,15 @@
 #include <unistd.h>
 
 /* Writes the folder and one NUL into buffer, leaves the rest of it as it was, and returns the
-   length; a buffer that is too small gets nothing and the size it needs. The caller declares
-   both numbers as Long, so they are long here. */
-long GetSystemDirectoryA(char *buffer, long size)
+   length; a buffer that is too small gets nothing and the size it needs. Both numbers are
+   32-bit, as in Windows (UINT). */
+unsigned int GetSystemDirectoryA(char *buffer, unsigned int size)
 {
     Dl_info info;
     char path[PATH_MAX];
     if (!dladdr((void *)GetSystemDirectoryA, &info) || !realpath(info.dli_fname, path))
         return 0;
-    long length = (long)(strrchr(path, '/') - path);
+    unsigned int length = (unsigned int)(strrchr(path, '/') - path);
     if (length + 1 > size)
         return length + 1;
     memcpy(buffer, path, length);
@@ -25,7 +25,7 @@ long GetSystemDirectoryA(char *buffer, long size)
     return length;
 }
 
-void Sleep(long milliseconds)
+void Sleep(unsigned int milliseconds)
 {
     usleep((useconds_t)milliseconds * 1000);
 }
