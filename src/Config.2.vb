@@ -484,6 +484,17 @@ Partial Public Class Config
     End Sub
 
     Private Sub btnDone_Click(sender As Object, e As EventArgs) Handles btnDone.Click
+        ' Blank fields get defaults: port 3389 for remote desktop, a host-only mask, and 9 as the
+        ' wake-up port, before the .rdp file below takes the port.
+        If txtRDP.Text = "" Then
+            txtRDP.Text = "3389"
+        End If
+        If txtMask.Text = "" Then
+            txtMask.Text = "255.255.255.255"
+        End If
+        If txtWPort.Text = "" Then
+            txtWPort.Text = "9"
+        End If
         ' selectedEnt must be a valid row. It is -1 after closing or after any check change, and
         ' then this line throws.
         If ListView1.Items(selectedEnt).SubItems(7).Text = "Yes" Then
@@ -495,9 +506,9 @@ Partial Public Class Config
                     textF = System.IO.File.ReadAllLines(Application.StartupPath & "\" & (selectedEnt + 1).ToString & ".rdp")
                     For i As Integer = 0 To (textF.Length - 1)
                         ' Every "full address:s:" line in the host's .rdp file is set to the new
-                        ' address and remote desktop port, 3389 when the port is left blank.
+                        ' address and remote desktop port.
                         If textF(i).Contains("full address:s:") Then
-                            textF(i) = "full address:s:" & txtIP.Text & ":" & If(txtRDP.Text = "", "3389", txtRDP.Text)
+                            textF(i) = "full address:s:" & txtIP.Text & ":" & txtRDP.Text
                         End If
                     Next
                     System.IO.File.WriteAllLines(Application.StartupPath & "\" & (selectedEnt + 1).ToString & ".rdp", textF)
@@ -514,17 +525,6 @@ Partial Public Class Config
                     End Try
                 End Try
             End If
-        End If
-        ' Blank fields get defaults: port 3389 for remote desktop, a host-only mask, and 9 as the
-        ' wake-up port.
-        If txtRDP.Text = "" Then
-            txtRDP.Text = "3389"
-        End If
-        If txtMask.Text = "" Then
-            txtMask.Text = "255.255.255.255"
-        End If
-        If txtWPort.Text = "" Then
-            txtWPort.Text = "9"
         End If
         ' Subitems by column: 2 name, 3 address, 4 mask, 5 hardware address, 6 remote desktop
         ' port, 8 wake-up port.
