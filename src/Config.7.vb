@@ -113,7 +113,7 @@ Partial Public Class Config
             If NUD_Tray.Value = Integer.Parse(o.SubItems(1).Text) Then
                 NUD_Tray.Value = 1
             ElseIf NUD_Tray.Value > 0 And NUD_Tray.Value < Integer.Parse(o.SubItems(1).Text) Then
-                ' A tray host above the moved row moves down one row with it.
+                ' A tray host above the moved row is pushed down one row by it.
                 NUD_Tray.Value += 1
             End If
             ListView1.SelectedItems(0).Remove()
