@@ -264,7 +264,7 @@ outofloop:
             threadDead = False
         End If
     End Sub
-    Private Sub Config_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub AddEntries_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If e.CloseReason <> CloseReason.WindowsShutDown And e.CloseReason <> CloseReason.FormOwnerClosing Then
             ' While a scan runs the form is hidden instead of closed so it stays alive; an idle
             ' form is disposed.

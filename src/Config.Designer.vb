@@ -9,7 +9,7 @@ Partial Public Class Config
     Private ret As Long
     Private MainDrive As String
     Private pathLen As Integer
-    Private path As String
+    Private exeName As String
     Private selectedEnt As Integer = -1
     Private _assembly As System.Reflection.Assembly
     Private currentWriting As Boolean = False
@@ -140,7 +140,7 @@ Partial Public Class Config
     Friend WithEvents ResetColorsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RunOnStartupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ConigOnOpenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ConfigOnOpenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CH8 As System.Windows.Forms.ColumnHeader
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents txtWPort As System.Windows.Forms.MaskedTextBox

@@ -29,7 +29,7 @@ Partial Public Class Config
         minWidth = 593 'minimum height and width
         If Not readOnce Then
             ListView1.Items.Clear()
-            If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & path & "_settings2") Then
+            If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & exeName & "_settings2") Then
                 'get settings
                 loadingBoo = True
                 currentWriting = True
@@ -39,7 +39,7 @@ Partial Public Class Config
                 waitWrite = False
                 tempArr = {0, 5, 1, 0, 0}
                 setting = tempArr
-                oRead = System.IO.File.OpenText(Application.StartupPath & "\" & path & "_settings2")
+                oRead = System.IO.File.OpenText(Application.StartupPath & "\" & exeName & "_settings2")
                 readIndex = 1
                 Try
                     ' The first line holds tray, interval in seconds, config-on-open,
@@ -62,13 +62,13 @@ Partial Public Class Config
                         End Try
                         Try
                             If Integer.Parse(setting(2)) <> 0 Then
-                                ConigOnOpenToolStripMenuItem.Checked = True
+                                ConfigOnOpenToolStripMenuItem.Checked = True
                             Else
-                                ConigOnOpenToolStripMenuItem.Checked = False
+                                ConfigOnOpenToolStripMenuItem.Checked = False
                             End If
                         Catch ex As Exception
                             setting(2) = 0
-                            ConigOnOpenToolStripMenuItem.Checked = False
+                            ConfigOnOpenToolStripMenuItem.Checked = False
                         End Try
                         Try
                             If Integer.Parse(setting(3)) <> 0 Then
@@ -217,7 +217,7 @@ Partial Public Class Config
             'Convert listview to code and don't loadingBoo back down
             index = 0
             newList.Clear()
-            newList.Add({NUD_Tray.Value, NumericUpDown1.Value, ConigOnOpenToolStripMenuItem.CheckState})
+            newList.Add({NUD_Tray.Value, NumericUpDown1.Value, ConfigOnOpenToolStripMenuItem.CheckState})
             For i As Integer = 0 To ListView1.Items.Count - 1
                 setting = {"", "", "", "", "", "", "", "", ""}
                 If ListView1.Items(i).Checked Then
@@ -275,23 +275,23 @@ Partial Public Class Config
         recall = ""
         Dim mLines() As String
         Try
-            mLines = IO.File.ReadAllLines(Application.StartupPath & "\" & path & "_settings2")
+            mLines = IO.File.ReadAllLines(Application.StartupPath & "\" & exeName & "_settings2")
             If (mLines.Length <> 0) Then
                 mLines(0) = NUD_Tray.Value _
                 & "," & NumericUpDown1.Value _
-                & "," & ConigOnOpenToolStripMenuItem.CheckState _
+                & "," & ConfigOnOpenToolStripMenuItem.CheckState _
                 & "," & AlwaysOnTopToolStripMenuItem.CheckState _
                 & "," & HideLowerPanelToolStripMenuItem.CheckState _
                 & "," & Me.Width _
                 & "," & Me.Height
 
-                IO.File.WriteAllLines(Application.StartupPath & "\" & path & "_settings2", mLines)
+                IO.File.WriteAllLines(Application.StartupPath & "\" & exeName & "_settings2", mLines)
             Else
-                If System.IO.File.Exists(Application.StartupPath & "\" & path & "_settings2") Then
-                    System.IO.File.Delete(Application.StartupPath & "\" & path & "_settings2")
+                If System.IO.File.Exists(Application.StartupPath & "\" & exeName & "_settings2") Then
+                    System.IO.File.Delete(Application.StartupPath & "\" & exeName & "_settings2")
                 End If
-                oWrite = System.IO.File.CreateText(Application.StartupPath & "\" & path & "_settings2")
-                System.IO.File.SetAttributes(Application.StartupPath & "\" & path & "_settings2", System.IO.FileAttributes.Normal)
+                oWrite = System.IO.File.CreateText(Application.StartupPath & "\" & exeName & "_settings2")
+                System.IO.File.SetAttributes(Application.StartupPath & "\" & exeName & "_settings2", System.IO.FileAttributes.Normal)
                 oWrite.Write("0,5,0,0,0,0,0")
             End If
             oWrite.Close()
@@ -321,11 +321,11 @@ Partial Public Class Config
             If Not loadingBoo Then
                 currentWriting = True
                 Dim listOrder As List(Of Integer) = New List(Of Integer)
-                If System.IO.File.Exists(Application.StartupPath & "\" & path & "_settings2") Then
-                    System.IO.File.Delete(Application.StartupPath & "\" & path & "_settings2")
+                If System.IO.File.Exists(Application.StartupPath & "\" & exeName & "_settings2") Then
+                    System.IO.File.Delete(Application.StartupPath & "\" & exeName & "_settings2")
                 End If
-                oWrite = System.IO.File.CreateText(Application.StartupPath & "\" & path & "_settings2")
-                System.IO.File.SetAttributes(Application.StartupPath & "\" & path & "_settings2", System.IO.FileAttributes.Normal)
+                oWrite = System.IO.File.CreateText(Application.StartupPath & "\" & exeName & "_settings2")
+                System.IO.File.SetAttributes(Application.StartupPath & "\" & exeName & "_settings2", System.IO.FileAttributes.Normal)
                 listOrder.Add(1)
                 listOrder.Clear()
                 'set first line
@@ -333,7 +333,7 @@ Partial Public Class Config
                 Dim iindex As Integer = 0
                 oWrite.WriteLine(NUD_Tray.Value _
                 & "," & NumericUpDown1.Value _
-                & "," & ConigOnOpenToolStripMenuItem.CheckState _
+                & "," & ConfigOnOpenToolStripMenuItem.CheckState _
                 & "," & AlwaysOnTopToolStripMenuItem.CheckState _
                 & "," & HideLowerPanelToolStripMenuItem.CheckState _
                 & "," & Me.Width _

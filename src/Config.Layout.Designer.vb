@@ -61,7 +61,7 @@ Partial Class Config
         Me.ImportCSVToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripSeparator5 = New System.Windows.Forms.ToolStripSeparator
         Me.RunOnStartupToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ConigOnOpenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ConfigOnOpenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripSeparator4 = New System.Windows.Forms.ToolStripSeparator
         Me.ExitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ExitToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem
@@ -457,7 +457,7 @@ Partial Class Config
         '
         'OptionsToolStripMenuItem
         '
-        Me.OptionsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PauseTimerToolStripMenuItem, Me.PingAllToolStripMenuItem, Me.ToolStripSeparator6, Me.CopyAsTableToolStripMenuItem, Me.ExportCSVToolStripMenuItem, Me.ImportCSVToolStripMenuItem, Me.ToolStripSeparator5, Me.RunOnStartupToolStripMenuItem, Me.ConigOnOpenToolStripMenuItem, Me.ToolStripSeparator4, Me.ExitToolStripMenuItem, Me.ExitToolStripMenuItem1})
+        Me.OptionsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PauseTimerToolStripMenuItem, Me.PingAllToolStripMenuItem, Me.ToolStripSeparator6, Me.CopyAsTableToolStripMenuItem, Me.ExportCSVToolStripMenuItem, Me.ImportCSVToolStripMenuItem, Me.ToolStripSeparator5, Me.RunOnStartupToolStripMenuItem, Me.ConfigOnOpenToolStripMenuItem, Me.ToolStripSeparator4, Me.ExitToolStripMenuItem, Me.ExitToolStripMenuItem1})
         Me.OptionsToolStripMenuItem.Name = "OptionsToolStripMenuItem"
         Me.OptionsToolStripMenuItem.Size = New System.Drawing.Size(43, 20)
         Me.OptionsToolStripMenuItem.Text = "Ping"
@@ -510,11 +510,11 @@ Partial Class Config
         Me.RunOnStartupToolStripMenuItem.Size = New System.Drawing.Size(156, 22)
         Me.RunOnStartupToolStripMenuItem.Text = "Run on Startup"
         '
-        'ConigOnOpenToolStripMenuItem
+        'ConfigOnOpenToolStripMenuItem
         '
-        Me.ConigOnOpenToolStripMenuItem.Name = "ConigOnOpenToolStripMenuItem"
-        Me.ConigOnOpenToolStripMenuItem.Size = New System.Drawing.Size(156, 22)
-        Me.ConigOnOpenToolStripMenuItem.Text = "Tray on Launch"
+        Me.ConfigOnOpenToolStripMenuItem.Name = "ConfigOnOpenToolStripMenuItem"
+        Me.ConfigOnOpenToolStripMenuItem.Size = New System.Drawing.Size(156, 22)
+        Me.ConfigOnOpenToolStripMenuItem.Text = "Tray on Launch"
         '
         'ToolStripSeparator4
         '

@@ -217,11 +217,11 @@ Partial Public Class Config
     End Sub
 
 
-    Private Sub ConigOnOpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConigOnOpenToolStripMenuItem.Click
-        If ConigOnOpenToolStripMenuItem.Checked = True Then
-            ConigOnOpenToolStripMenuItem.Checked = False
+    Private Sub ConfigOnOpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfigOnOpenToolStripMenuItem.Click
+        If ConfigOnOpenToolStripMenuItem.Checked = True Then
+            ConfigOnOpenToolStripMenuItem.Checked = False
         Else
-            ConigOnOpenToolStripMenuItem.Checked = True
+            ConfigOnOpenToolStripMenuItem.Checked = True
         End If
         If loadingBoo = False Then
             fioWriteSettings()

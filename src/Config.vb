@@ -12,12 +12,12 @@ Partial Public Class Config
         ' For a drive root such as "C:\" (length 3), this makes the Mid below still start just
         ' after the backslash.
         If pathLen = 3 Then pathLen = 2
-        path = System.Reflection.Assembly.GetExecutingAssembly().Location
+        exeName = System.Reflection.Assembly.GetExecutingAssembly().Location
         ' Example: with the start folder "C:\Tools" (length 8), "C:\Tools\app.exe" becomes
         ' "app.exe"; the next lines drop the last four characters and leave "app".
-        path = Mid(path, pathLen + 2)
-        pathLen = Len(path)
-        path = Mid(path, 1, pathLen - 4)
+        exeName = Mid(exeName, pathLen + 2)
+        pathLen = Len(exeName)
+        exeName = Mid(exeName, 1, pathLen - 4)
 
         sSystemRoot = Space(255)
         ret = Form1.GetSystemDirectory(sSystemRoot, 255)

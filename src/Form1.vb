@@ -15,7 +15,7 @@ Public Class Form1
     Dim sSystemRoot As String
     Dim ret As Long
     Dim MainDrive As String
-    Dim path As String
+    Dim exeName As String
     Dim aliveIMG As System.Drawing.Image
     Dim deadIMG As System.Drawing.Image
     Dim pauseIMG As System.Drawing.Image
@@ -30,7 +30,7 @@ Public Class Form1
     Dim numberEntries As Integer = 0
     Dim visibleEntries As New List(Of Integer)
     Public Config As Config
-    Dim lauchConfig As Boolean = False
+    Dim launchConfig As Boolean = False
     Dim rebuildThreads As Boolean = False
     Dim timerResults(5) As Integer
     Dim results() As Boolean
@@ -79,10 +79,10 @@ Public Class Form1
         If iLen = 3 Then
             iLen = 2
         End If
-        path = Assembly.GetExecutingAssembly.Location
-        path = Mid$(path, iLen + 2)
-        iLen = Len(path)
-        path = Mid$(path, 1, iLen - 4)
+        exeName = Assembly.GetExecutingAssembly.Location
+        exeName = Mid$(exeName, iLen + 2)
+        iLen = Len(exeName)
+        exeName = Mid$(exeName, 1, iLen - 4)
         ' The buffer is padded to 255 spaces for the API to write into. The padding and one
         ' trailing character are then cut off so sSystemRoot can be joined with "\shutdown.exe".
         sSystemRoot = Space(255)
@@ -103,9 +103,9 @@ Public Class Form1
         ' The settings file is "<exe name>_settings2" next to the executable. Its first line is
         ' the header (tray default, interval in seconds, launch flag), and every later line is one
         ' entry.
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & path & "_settings2") Then
+        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & exeName & "_settings2") Then
             Try
-                oRead = File.OpenText(Application.StartupPath & "\" & path & "_settings2")
+                oRead = File.OpenText(Application.StartupPath & "\" & exeName & "_settings2")
                 Dim templen As Integer = 1
                 tempEntries = oRead.ReadLine.ToString.Split(",")
                 oRead.Close()
@@ -125,13 +125,13 @@ Public Class Form1
         Else
             ' Default header: tray default 0 matches no entry (slots are compared as index + 1, so
             ' at least 1), the interval is 5 s, and the launch flag is 0.
-            owrite = File.CreateText(Application.StartupPath & "\" & path & "_settings2")
-            File.SetAttributes(Application.StartupPath & "\" & path & "_settings2", FileAttributes.Normal)
+            owrite = File.CreateText(Application.StartupPath & "\" & exeName & "_settings2")
+            File.SetAttributes(Application.StartupPath & "\" & exeName & "_settings2", FileAttributes.Normal)
             owrite.Write("0,5,0")
             owrite.Close()
         End If
 
-        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & path & "_settings2") Then
+        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & exeName & "_settings2") Then
             startTimer()
             setPingMenuItems()
         Else
@@ -156,13 +156,13 @@ Public Class Form1
         Try
             Dim returnString As String = ""
 
-            Dim lines() As String = System.IO.File.ReadAllLines(Application.StartupPath & "\" & path & "_settings2")
+            Dim lines() As String = System.IO.File.ReadAllLines(Application.StartupPath & "\" & exeName & "_settings2")
             For i As Integer = 1 To lines.Length - 1
                 If i = lines.Length - 1 Then
                     returnString = lines(i)
                 End If
             Next
-            Using sw As StreamWriter = New StreamWriter(Application.StartupPath & "\" & path & "_settings2", False)
+            Using sw As StreamWriter = New StreamWriter(Application.StartupPath & "\" & exeName & "_settings2", False)
 
                 sw.WriteLine(returnString)
                 For i = 0 To lines.Length - 2
@@ -192,9 +192,9 @@ Public Class Form1
         trayDefault = fileIn(0)(0)
         ' The text "0" converts to False. In that case the menu item is unchecked here and Config
         ' is brought up at the end of this method.
-        lauchConfig = fileIn(0)(2)
-        If lauchConfig = 0 Then
-            Config.ConigOnOpenToolStripMenuItem.Checked = False
+        launchConfig = fileIn(0)(2)
+        If launchConfig = 0 Then
+            Config.ConfigOnOpenToolStripMenuItem.Checked = False
         End If
         ' Once the header is removed, fileIn index i is ListView row i. AccessControl colours rows
         ' on that basis.
@@ -304,7 +304,7 @@ Public Class Form1
                 PingMenuStrip4.Text = fileIn(visibleEntries(3))(2)
                 PingMenuStrip5.Text = fileIn(visibleEntries(4))(2)
         End Select
-        If Not lauchConfig Then
+        If Not launchConfig Then
             Config.Visible = True
             If Config.WindowState = FormWindowState.Minimized Then
                 Config.WindowState = FormWindowState.Normal
@@ -612,7 +612,7 @@ Public Class Form1
             Else
                 startTimer()
             End If
-            If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & path & "_settings2") Then
+            If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & exeName & "_settings2") Then
 
                 ' traySet is True when the tray default is one of the first five visible slots.
                 ' The loop below then sets the icon itself.
@@ -747,7 +747,7 @@ Public Class Form1
 #Region "ContextMenuEvents"
 
     Private Sub ContextMenuStrip1_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Closing
-        If File.Exists(Application.StartupPath & "\" & path & "_settings2") Then
+        If File.Exists(Application.StartupPath & "\" & exeName & "_settings2") Then
             ' The timer restarts even while paused. The next Tick sees "Resume" and stops it
             ' again.
             startTimer()

@@ -138,7 +138,7 @@ Public Class ConfigTests
         OnUi(Sub() Config.AlwaysOnTopToolStripMenuItem.PerformClick())
         OnUi(Sub() Raise(Config.HideLowerPanelToolStripMenuItem, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
         Assert.False(OnUi(Function() Config.Panel1.Visible))
-        OnUi(Sub() Config.ConigOnOpenToolStripMenuItem.PerformClick())
+        OnUi(Sub() Config.ConfigOnOpenToolStripMenuItem.PerformClick())
         Assert.Equal({"0", "7", "1", "1", "1"}, Settings()(0).Split(","c).Take(5).ToArray())
         Start(Settings())
         Assert.Equal(7D, OnUi(Function() Config.NumericUpDown1.Value))
