@@ -26,11 +26,11 @@ Partial Public Class Config
         Dim firstTime As Boolean = False
         ' The first column is fixed at 39. A width of -2 autosizes the other columns to fit
         ' both header and contents.
-        For Each itm As Object In ListView1.Columns()
+        For Each itm As ColumnHeader In ListView1.Columns
             If firstTime Then
                 itm.Width = -2
             Else
-                itm.width = 39
+                itm.Width = 39
                 firstTime = True
             End If
         Next
@@ -77,13 +77,13 @@ Partial Public Class Config
             Dim topmostcache As Boolean = TopMost
             topMostConfig = False
             AccessTopMost()
-            Dim resolvedbool As Boolean = False
-            ' Answering Yes sets resolvedbool to False, and False means rows whose name is
+            Dim keepUnresolved As Boolean = False
+            ' Answering Yes sets keepUnresolved to False, and False means rows whose name is
             ' still the bare IP are dropped.
             If MsgBox("Skip entries that do not resolve names?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                resolvedbool = False
+                keepUnresolved = False
             Else
-                resolvedbool = True
+                keepUnresolved = True
             End If
             topMostConfig = topmostcache
             AccessTopMost()
@@ -138,9 +138,7 @@ Partial Public Class Config
                 Dim table(dwNumEntries) As MIB_IPNETROW
 
                 ' Loop over each entry and convert from pointer to structure
-                Dim convertmacarray() As String = New String() {0, 0, 0, 0, 0, 0, 0, 0, 0}
-
-                Dim ary2 As List(Of String) = New List(Of String)
+                Dim seenMacs As List(Of String) = New List(Of String)
                 For nIndex As Integer = 0 To dwNumEntries - 1
 
                     Try
@@ -153,33 +151,33 @@ Partial Public Class Config
                         End If
 
                         ' Process reserved entries
-                        Dim ipnp As String = ""
+                        Dim ipText As String = ""
                         Dim ipName As String = ""
                         Try
                             ' GetBytes returns the integer's bytes in machine order, which
                             ' restores the order they had in the table's memory, so the octets
                             ' come out as stored.
                             Dim ipAddr As New System.Net.IPAddress(BitConverter.GetBytes(table(nIndex).dwAddr))
-                            ipnp = ipAddr.ToString()
+                            ipText = ipAddr.ToString()
 
                             ' The first octet 224–239 is the IPv4 multicast range, which holds
                             ' no real hosts.
-                            If Int32.Parse(ipnp.Split(".")(0)) >= 224 And Int32.Parse(ipnp.Split(".")(0)) <= 239 Then
+                            If Int32.Parse(ipText.Split(".")(0)) >= 224 And Int32.Parse(ipText.Split(".")(0)) <= 239 Then
                                 Continue For
                             End If
 
-                            If ipnp = "0.0.0.0" Then Continue For
+                            If ipText = "0.0.0.0" Then Continue For
 
                             Try
                                 Dim ipHostEntry As IPHostEntry = Dns.GetHostEntry(ipAddr.ToString())
-                                ipName = ipHostEntry.HostName.ToString
+                                ipName = ipHostEntry.HostName
                             Catch ex As Exception
 
                             Finally
 
                                 If ipName = "" Then
                                     Try
-                                        ipName = GetMacAddress(ipnp)(0)
+                                        ipName = GetMacAddress(ipText)(0)
 
                                     Catch ex As Exception
 
@@ -187,9 +185,9 @@ Partial Public Class Config
                                 End If
 
                             End Try
-                            ' This is the last fallback. With resolvedbool False, a name equal
+                            ' This is the last fallback. With keepUnresolved False, a name equal
                             ' to the IP makes the row be skipped further down.
-                            If ipName = "" Then ipName = ipnp
+                            If ipName = "" Then ipName = ipText
 
                             Try
                                 Try
@@ -197,15 +195,15 @@ Partial Public Class Config
                                     ' second check tests the result of the first, so GetMAC
                                     ' runs only when the GetMacAddress value is also a duplicate
                                     ' or the call threw.
-                                    If ary2.Contains(macAddr) Then
-                                        macAddr = GetMacAddress(ipnp)(1)
+                                    If seenMacs.Contains(macAddr) Then
+                                        macAddr = GetMacAddress(ipText)(1)
                                     End If
                                 Catch ex As Exception
 
                                 End Try
                                 Try
-                                    If ary2.Contains(macAddr) Then
-                                        macAddr = GetMAC(ipnp)
+                                    If seenMacs.Contains(macAddr) Then
+                                        macAddr = GetMAC(ipText)
                                     End If
                                 Catch ex As Exception
 
@@ -216,33 +214,31 @@ Partial Public Class Config
                             End Try
                             ' The MAC is recorded even if it is still a duplicate, so later
                             ' rows compare against it too.
-                            ary2.Add(macAddr)
+                            seenMacs.Add(macAddr)
                         Catch ex As Exception
                             Continue For
                         End Try
 
-                        Dim ipnp2 As String = ipName.Replace(".", "")
-                        If resolvedbool = False Then
-                            If ipnp = ipName.ToString Then Continue For
-                        Else
+                        If keepUnresolved = False Then
+                            If ipText = ipName Then Continue For
                         End If
-                        ipnp2 = Split(Replace(ipName, "www.", ""), ".")(0)
+                        Dim shortName As String = Split(Replace(ipName, "www.", ""), ".")(0)
                         ' StrThread layout for AccessControl: 0 blank, 1 next 1-based row
                         ' number, 2 name, 3 IP, 4 mask, 5 MAC with colons, 6 "3389", 7 blank,
                         ' 8 "9".
                         StrThread(0) = ""
                         StrThread(1) = (ListView1.Items.Count + 1).ToString
-                        If resolvedbool = False Then
-                            StrThread(2) = ipnp2
+                        If keepUnresolved = False Then
+                            StrThread(2) = shortName
                         Else
-                            If Long.TryParse(ipnp2, 0) = True Then
+                            If Long.TryParse(shortName, 0) = True Then
                                 StrThread(2) = ipName
                             Else
-                                StrThread(2) = Split(Replace(ipName, "www.", ""), ".")(0)
+                                StrThread(2) = shortName
                             End If
                         End If
 
-                        StrThread(3) = ipnp
+                        StrThread(3) = ipText
 
                         StrThread(4) = subnetmaskPnic
 
@@ -299,17 +295,17 @@ Partial Public Class Config
                 End If
                 entry.Dispose()
             Next
-            Dim ColgetPrimaryNic1 As Collection
-            Dim subnetmaskPnic1 As String
+            Dim ColgetPrimaryNic As Collection
+            Dim subnetmaskPnic As String
             ' GetPrimaryNic is not guarded here. An empty result makes item 8 throw, and the
             ' outer Catch ends the whole scan.
-            ColgetPrimaryNic1 = GetPrimaryNic()
+            ColgetPrimaryNic = GetPrimaryNic()
 
-            subnetmaskPnic1 = ColgetPrimaryNic1(8).ToString
-            If subnetmaskPnic1.Contains("Gateway:") = True Or subnetmaskPnic1 = "0.0.0.0" Or subnetmaskPnic1.Contains("DNS entry:") = True Then
-                subnetmaskPnic1 = "255.255.255.255"
+            subnetmaskPnic = ColgetPrimaryNic(8).ToString
+            If subnetmaskPnic.Contains("Gateway:") = True Or subnetmaskPnic = "0.0.0.0" Or subnetmaskPnic.Contains("DNS entry:") = True Then
+                subnetmaskPnic = "255.255.255.255"
             End If
-            Dim namepc As String = ""
+            Dim macAddress As String = ""
             For Each pcName As String In computerNames
 
                 root.Path = "WinNT://" + pcName
@@ -318,28 +314,28 @@ Partial Public Class Config
 
                     Try
                         If netComputer.SchemaClassName = "Computer" Then
-                            Dim hostInfo As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(netComputer.Name.ToString)
+                            Dim hostInfo As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(netComputer.Name)
                             Dim addresslist() As IPAddress = hostInfo.AddressList
-                            Dim ipstrName As String = ""
+                            Dim ipText As String = ""
                             For i As Integer = 0 To addresslist.Length - 1
                                 StrThread(0) = ""
                                 StrThread(1) = (ListView1.Items.Count + 1).ToString
-                                StrThread(2) = netComputer.Name.ToString
+                                StrThread(2) = netComputer.Name
 
                                 If Long.TryParse(addresslist(i).ToString.Replace(".", ""), 0) = True Then
-                                    ipstrName = addresslist(i).ToString
-                                    namepc = ""
+                                    ipText = addresslist(i).ToString
+                                    macAddress = ""
 
                                     Try
 
                                         Try
-                                            namepc = GetMacAddress(ipstrName)(1)
+                                            macAddress = GetMacAddress(ipText)(1)
                                         Catch ex As Exception
 
                                         Finally
                                             Try
 
-                                                If namepc = "00:00:00:00:00:00" Or namepc = "" Then namepc = GetMAC(ipstrName)
+                                                If macAddress = "00:00:00:00:00:00" Or macAddress = "" Then macAddress = GetMAC(ipText)
                                             Catch ex As Exception
 
                                             End Try
@@ -350,11 +346,11 @@ Partial Public Class Config
 
                                     End Try
                                     ' Only hosts that yielded a non-zero MAC are added.
-                                    If namepc <> "00:00:00:00:00:00" And namepc <> "" Then
-                                        StrThread(3) = ipstrName
-                                        StrThread(4) = subnetmaskPnic1
+                                    If macAddress <> "00:00:00:00:00:00" And macAddress <> "" Then
+                                        StrThread(3) = ipText
+                                        StrThread(4) = subnetmaskPnic
 
-                                        StrThread(5) = (namepc)
+                                        StrThread(5) = (macAddress)
 
                                         StrThread(6) = "3389"
                                         StrThread(7) = ""
@@ -409,17 +405,17 @@ Partial Public Class Config
         If IsHostAccessible(ipAddress) = False Then Return Nothing
 
         Try
-            Dim newNbtProcess As New ProcessStartInfo()
-            Dim nbtstatProcess As New Process()
+            Dim nbtstatStartInfo As New ProcessStartInfo()
+            Dim nbtstatProcess As Process
 
-            newNbtProcess.FileName = "nbtstat"
-            newNbtProcess.RedirectStandardInput = False
-            newNbtProcess.RedirectStandardOutput = True
-            newNbtProcess.CreateNoWindow = True
-            newNbtProcess.Arguments = "-a " + ipAddress
-            newNbtProcess.UseShellExecute = False
+            nbtstatStartInfo.FileName = "nbtstat"
+            nbtstatStartInfo.RedirectStandardInput = False
+            nbtstatStartInfo.RedirectStandardOutput = True
+            nbtstatStartInfo.CreateNoWindow = True
+            nbtstatStartInfo.Arguments = "-a " + ipAddress
+            nbtstatStartInfo.UseShellExecute = False
 
-            nbtstatProcess = Process.Start(newNbtProcess)
+            nbtstatProcess = Process.Start(nbtstatStartInfo)
 
             Dim nbtstatOutputLine As Integer = -1
             ' Lines are read up to the dashed separator before nbtstat's name table. If output
@@ -481,7 +477,7 @@ Partial Public Class Config
         Return BitConverter.ToString(macBytes).Replace("-", ":")
     End Function
 
-    Public Function GetPrimaryNic() As Object
+    Public Function GetPrimaryNic() As Collection
         Dim nicInfo As New Collection()
         For Each nic As NetworkInterface In NetworkInterface.GetAllNetworkInterfaces()
             For Each gateway As GatewayIPAddressInformation In nic.GetIPProperties().GatewayAddresses

@@ -4,7 +4,7 @@ Imports System.Threading
 Partial Public Class Config
     Inherits System.Windows.Forms.Form
 
-#Region "references to external methods"
+#Region "Cross-thread access"
 
     Private Sub AccessControl()
         If InvokeRequired Then
@@ -103,7 +103,7 @@ Partial Public Class Config
 
     Public Function scan() As List(Of String())
         scanResultIndex = 0
-        Dim temp As Boolean = TopMost
+        Dim topMostCache As Boolean = TopMost
 
         ' TopMost is cleared while the question is shown and restored afterwards.
         topMostConfig = False
@@ -115,7 +115,7 @@ Partial Public Class Config
         Else
             scanIgnoreNames = True
         End If
-        topMostConfig = temp
+        topMostConfig = topMostCache
         AccessTopMost()
 
         runningThread = True
@@ -128,7 +128,6 @@ Partial Public Class Config
             AddFromNetworkScanThread()
             clsThreads = New List(Of Thread)
             Dim threadPasses As Integer = 0
-            scanResults.Clear()
 
             If Not My.Computer.Network.IsAvailable Then
                 ' The Finally block still runs on this early return, so the controls come back.
@@ -255,14 +254,13 @@ Partial Public Class Config
 
             Dim ip As String = AllIPs(id)
             Dim HostName As String = ""
-            Dim MACAddress As String = ""
-            Dim StrThread() As String = New String(9) {}
+            Dim newRow() As String
             Dim tryGetMAC As Boolean = False
 
             Dim nbResult() As String = New String(1) {"", ""}
 
             Try
-                StrThread = New String(8) {0, 0, 0, "bad IP", 0, 0, 0, 0, 0}
+                newRow = New String(8) {0, 0, 0, "bad IP", 0, 0, 0, 0, 0}
 
                 Try
                     nbResult = GetMacAddress(ip)
@@ -295,11 +293,9 @@ Partial Public Class Config
 
                 ' A host with no hardware address is never listed.
                 If Not nbResult(1) = "" Then
-                    StrThread = New String(8) {0, 0, 0, "bad IP", 0, 0, 0, 0, 0}
-
                     Try
-                        Dim hosting As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(ip)
-                        HostName = hosting.HostName.ToString
+                        Dim hostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(ip)
+                        HostName = hostEntry.HostName
 
                         Dim tempHostname As Long = 0
                         If Long.TryParse(HostName.Replace(".", ""), tempHostname) = True Then HostName = nbResult(0)
@@ -319,42 +315,42 @@ Partial Public Class Config
                         End If
                     End If
 
-                    Dim RDP As Boolean = True
+                    Dim reachable As Boolean = True
 
                     ' Only a host whose address came from GetMAC must pass IsHostAccessible.
-                    ' Otherwise RDP stays True.
+                    ' Otherwise reachable stays True.
                     If tryGetMAC Then
                         Try
-                            RDP = IsHostAccessible(ip)
+                            reachable = IsHostAccessible(ip)
                         Catch
-                            RDP = False
+                            reachable = False
                         End Try
                     End If
 
-                    If RDP Then
-                        StrThread(0) = ""
-                        StrThread(1) = ""
+                    If reachable Then
+                        newRow(0) = ""
+                        newRow(1) = ""
 
                         If scanNetBIOSPrio = True Then
                             If Not nbResult(0) = "" Then
-                                StrThread(2) = nbResult(0)
+                                newRow(2) = nbResult(0)
                             Else
-                                StrThread(2) = HostName
+                                newRow(2) = HostName
                             End If
                         Else
-                            StrThread(2) = HostName
+                            newRow(2) = HostName
                         End If
 
                         ' AccessControl compares index 3 (address) and index 5 (hardware address)
                         ' to find duplicates.
-                        StrThread(3) = ip
-                        StrThread(4) = scanSubnet
-                        StrThread(5) = nbResult(1)
-                        StrThread(6) = "3389"
-                        StrThread(7) = ""
-                        StrThread(8) = "9"
+                        newRow(3) = ip
+                        newRow(4) = scanSubnet
+                        newRow(5) = nbResult(1)
+                        newRow(6) = "3389"
+                        newRow(7) = ""
+                        newRow(8) = "9"
                         SyncLock scanResults
-                            scanResults.Add(StrThread)
+                            scanResults.Add(newRow)
                         End SyncLock
 
                         ' If a second lookup gives a different hardware address, a copy with that
@@ -363,12 +359,12 @@ Partial Public Class Config
                         If Not tryGetMAC Then
                             Try
                                 Dim newMAC As String = GetMAC(ip)
-                                If Not newMAC = StrThread(5) Then
-                                    Dim s7() As String = StrThread.Clone()
-                                    s7(5) = newMAC
+                                If Not newMAC = newRow(5) Then
+                                    Dim otherMacRow() As String = newRow.Clone()
+                                    otherMacRow(5) = newMAC
                                     Sleep(500)
                                     SyncLock scanResults
-                                        scanResults.Add(s7)
+                                        scanResults.Add(otherMacRow)
                                     End SyncLock
                                 End If
                             Catch
@@ -393,7 +389,6 @@ Partial Public Class Config
                 AddFromWorkgroupToolStripMenuItem.Enabled = False
                 skipWrite = True
                 ListView1.Enabled = False
-                skipWrite = True
 
                 Try
                     loadingBoo = True
@@ -464,7 +459,6 @@ Partial Public Class Config
         AddFromWorkgroupToolStripMenuItem.Enabled = False
         skipWrite = True
         ListView1.Enabled = False
-        AddEntries.btnRun.Enabled = False
         Dim newThread As New System.Threading.Thread(AddressOf Me.GetNetworkComputers)
 
         newThread.Start()
@@ -579,16 +573,16 @@ Partial Public Class Config
     Private Sub ListView_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles ListView1.ItemDrag
         ' Dragging is allowed only for a single selected row.
         If Not ListView1.SelectedItems.Count = 1 Then Exit Sub
-        Dim iTemRray(sender.SelectedItems.Count - 1) As ListViewItem
+        Dim draggedItems(sender.SelectedItems.Count - 1) As ListViewItem
         Dim Index As Integer = 0
 
         For Each Item As ListViewItem In sender.SelectedItems
-            iTemRray(Index) = Item
+            draggedItems(Index) = Item
             Index += 1
         Next
 
         ' The format string must match the one checked in ListView_DragEnter.
-        sender.DoDragDrop(New DataObject("System.Windows.Forms.ListViewItem()", iTemRray), DragDropEffects.Move)
+        sender.DoDragDrop(New DataObject("System.Windows.Forms.ListViewItem()", draggedItems), DragDropEffects.Move)
     End Sub
 
     Private Sub ListView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListView1.DragEnter
