@@ -11,10 +11,10 @@ Partial Public Class Config
     Private Structure MIB_IPNETROW
         Public dwIndex As Integer
         Public dwPhysAddrLen As Integer
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=6)> _
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=MAXLEN_PHYSADDR)> _
         Public dwPhysAddr As Byte()
         Public dwAddr As Integer
-        Public dwStructure As Integer
+        Public dwType As Integer
     End Structure
 
     Partial Public Class MyUpDown
@@ -26,7 +26,6 @@ Partial Public Class Config
         ''' </summary>
         Public Overrides Sub UpButton()
             Me.Increment = 0
-            Dim newValue As Integer = -1
             Dim idFound As Boolean = False
             For Each i In Form1.Config.ListView1.Items
                 If i.Checked = True Then
@@ -37,7 +36,6 @@ Partial Public Class Config
                         Exit For
                     ElseIf Me.Value = Integer.Parse(i.SubItems(1).Text) Then
                         idFound = True
-                        newValue = Integer.Parse(i.SubItems(1).Text)
                     End If
                 End If
             Next

@@ -10,10 +10,10 @@ Partial Public Class Config
         skipWrite = True
         loadingBoo = True
 
-        Dim tmpChk As Boolean = False
+        Dim wasChecked As Boolean = False
         Dim Index As Integer = 0
         Dim previousItem As ListViewItem = ListView1.SelectedItems(0)
-        If previousItem.Checked Then tmpChk = True
+        If previousItem.Checked Then wasChecked = True
 
         For cnt = 0 To ListView1.Items.Count - 1
             ' Attached .rdp files are named by the row number in column 1. Each is parked as
@@ -31,11 +31,7 @@ Partial Public Class Config
 
         Try
             Dim lw As ListView = CType(sender, ListView)
-            Dim a As List(Of ListViewItem) = CType(e.Data.GetData("System.Collections.Generic.List(Of System.Windows.Forms.ListViewItem)"), List(Of ListViewItem))
             Dim p As System.Drawing.Point = lw.PointToClient(New Point(e.X, e.Y))
-            Dim dragToItem As ListViewItem = lw.GetItemAt(p.X, p.Y)
-            Dim dragIndex As Integer
-            If dragToItem IsNot Nothing Then dragIndex = dragToItem.Index
             Dim HitTestLocation As ListViewHitTestInfo = lw.HitTest(p.X, p.Y)
             If HitTestLocation.Item Is Nothing Then
                 ListView1.Items.Add(previousItem)
@@ -77,7 +73,7 @@ Partial Public Class Config
                 Next
             End If
             ' This puts back the checked state read before the item was removed.
-            If tmpChk Then ListView1.Items(ListView1.Items.IndexOf(previousItem)).Checked = True
+            If wasChecked Then previousItem.Checked = True
 
 
             skipWrite = False
@@ -109,15 +105,15 @@ Partial Public Class Config
                 End If
             Next
 
-            Dim o As ListViewItem = ListView1.SelectedItems(0)
-            If NUD_Tray.Value = Integer.Parse(o.SubItems(1).Text) Then
+            Dim movedItem As ListViewItem = ListView1.SelectedItems(0)
+            If NUD_Tray.Value = Integer.Parse(movedItem.SubItems(1).Text) Then
                 NUD_Tray.Value = 1
-            ElseIf NUD_Tray.Value > 0 And NUD_Tray.Value < Integer.Parse(o.SubItems(1).Text) Then
+            ElseIf NUD_Tray.Value > 0 And NUD_Tray.Value < Integer.Parse(movedItem.SubItems(1).Text) Then
                 ' A tray host above the moved row is pushed down one row by it.
                 NUD_Tray.Value += 1
             End If
             ListView1.SelectedItems(0).Remove()
-            ListView1.Items.Insert(0, o)
+            ListView1.Items.Insert(0, movedItem)
 
             'update rdps
             For cnt = 0 To ListView1.Items.Count - 1
@@ -162,17 +158,17 @@ Partial Public Class Config
     Private Sub UncheckSelectedToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UncheckSelectedToolStripMenuItem.Click
         skipWrite = True
         safeMultiChecking = True
-        Dim selectedEnt As Integer = 0
-        Dim uncNut As Boolean = False
+        Dim row As Integer = 0
+        Dim trayUnchecked As Boolean = False
         For Each a As Object In ListView1.SelectedItems
-            selectedEnt = Integer.Parse(a.SubItems(1).Text) - 1
-            ListView1.Items(selectedEnt).Checked = False
-            ListView1.Items(selectedEnt).UseItemStyleForSubItems = False
-            ListView1.Items(selectedEnt).SubItems(1).BackColor = Color.White
+            row = Integer.Parse(a.SubItems(1).Text) - 1
+            ListView1.Items(row).Checked = False
+            ListView1.Items(row).UseItemStyleForSubItems = False
+            ListView1.Items(row).SubItems(1).BackColor = Color.White
             ' If the tray host is among the unchecked rows, the tray number is stepped down one.
-            If selectedEnt + 1 = NUD_Tray.Value Then uncNut = True
+            If row + 1 = NUD_Tray.Value Then trayUnchecked = True
         Next
-        If uncNut Then NUD_Tray.DownButton()
+        If trayUnchecked Then NUD_Tray.DownButton()
         ListView1.SelectedItems.Clear()
         skipWrite = False
         safeMultiChecking = False
@@ -194,7 +190,7 @@ Partial Public Class Config
     Private Sub NUD_Tray_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles NUD_Tray.Leave
         If loadingBoo = False Then
             skipWrite = True
-            Dim newTrayIp As Integer = -1
+            Dim lastChecked As Integer = -1
             Dim itemChecked As Boolean = False
             For Each Item In Form1.Config.ListView1.Items
                 If Item.Checked = True Then
@@ -202,13 +198,13 @@ Partial Public Class Config
                         itemChecked = True
                         Exit For
                     Else
-                        newTrayIp = Integer.Parse(Item.SubItems(1).Text)
+                        lastChecked = Integer.Parse(Item.SubItems(1).Text)
                     End If
                 End If
             Next
-            If itemChecked = False And newTrayIp <> -1 Then
-                NUD_Tray.Value = newTrayIp
-            ElseIf newTrayIp = -1 And itemChecked = False Then
+            If itemChecked = False And lastChecked <> -1 Then
+                NUD_Tray.Value = lastChecked
+            ElseIf lastChecked = -1 And itemChecked = False Then
                 NUD_Tray.Value = 0
             End If
 
@@ -383,12 +379,12 @@ Partial Public Class Config
 #Region "Form options"
     Private Sub FitWindowToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FitWindowToolStripMenuItem.Click
         Dim found As Boolean = False
-        For Each header In ListView1.Columns
+        For Each header As ColumnHeader In ListView1.Columns
             If found = True Then
                 header.Width = -2
             Else
                 ' The first column is fixed at 39 px, and every other column is auto-sized.
-                header.width = 39
+                header.Width = 39
                 found = True
             End If
         Next
@@ -510,10 +506,5 @@ Partial Public Class Config
     End Sub
 
 #End Region
-
-    Partial Public Class MyUpDown
-        Inherits System.Windows.Forms.NumericUpDown
-
-    End Class
 
 End Class
