@@ -148,18 +148,12 @@ Partial Public Class Config
             ListView1.Enabled = False : btnDone.Visible = True : btnCancel.Visible = True : btnAdd.Visible = False : Panel1.Visible = True
             ' The column layout is 2 NetBIOS name, 3 IP, 4 mask, 5 MAC, 6 RDP port and 8 wake
             ' port.
-            Dim sevText As String = ListView1.Items.Item(i).SubItems.Item(2).Text
-            Dim sipText As String = ListView1.Items.Item(i).SubItems.Item(3).Text
-            Dim smacText As String = ListView1.Items.Item(i).SubItems.Item(5).Text
-            Dim smaskText As String = ListView1.Items.Item(i).SubItems.Item(4).Text
-            Dim srdpText As String = ListView1.Items.Item(i).SubItems.Item(6).Text
-            Dim swPortText As String = ListView1.Items.Item(i).SubItems.Item(8).Text
-            txtNetBios.Text = sevText
-            txtIP.Text = sipText
-            txtMAC.Text = smacText
-            txtMask.Text = smaskText
-            txtRDP.Text = srdpText
-            txtWPort.Text = swPortText
+            txtNetBios.Text = ListView1.Items.Item(i).SubItems.Item(2).Text
+            txtIP.Text = ListView1.Items.Item(i).SubItems.Item(3).Text
+            txtMAC.Text = ListView1.Items.Item(i).SubItems.Item(5).Text
+            txtMask.Text = ListView1.Items.Item(i).SubItems.Item(4).Text
+            txtRDP.Text = ListView1.Items.Item(i).SubItems.Item(6).Text
+            txtWPort.Text = ListView1.Items.Item(i).SubItems.Item(8).Text
         End If
     End Sub
 
@@ -199,14 +193,8 @@ Partial Public Class Config
             ' until updateEnt runs.
             For i = 0 To ListView1.Items.Count - 1
                 If ListView1.Items.Item(i).SubItems.Item(7).Text = "Yes" Then
-                    If selectedEnt < i Then
-                        If File.Exists(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp") Then
-                            My.Computer.FileSystem.RenameFile(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp", ((i + 1) & ".rdp"))
-                        End If
-                    Else
-                        If File.Exists(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp") Then
-                            My.Computer.FileSystem.RenameFile(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp", ((i + 1) & ".rdp"))
-                        End If
+                    If File.Exists(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp") Then
+                        My.Computer.FileSystem.RenameFile(Application.StartupPath & "\temp" & ListView1.Items.Item(i).SubItems.Item(1).Text & ".rdp", ((i + 1) & ".rdp"))
                     End If
                 End If
             Next
@@ -219,7 +207,7 @@ Partial Public Class Config
             topMostConfig = Me.TopMost
             ' TopMost is turned off so the message boxes and the mstsc editor are not hidden
             ' behind this form. The Finally blocks put it back.
-            Me.TopMost = 0
+            Me.TopMost = False
             _assembly = Reflection.Assembly.GetExecutingAssembly()
             If System.IO.File.Exists(Application.StartupPath & "\" & selectedEnt + 1 & ".rdp") Then
                 Try
@@ -319,7 +307,7 @@ Partial Public Class Config
     Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown1.ValueChanged
         ' Settings are saved only when a write is not already running and loading has finished.
         ' Values set while loading therefore do not cause a write back.
-        If currentWriting = False And loadingBoo = 0 Then
+        If currentWriting = False And loadingBoo = False Then
             fioWriteSettings()
         End If
     End Sub
@@ -352,10 +340,10 @@ Partial Public Class Config
                     If bools(i) = False Then
                         ' The sub-item colour only shows once the row stops using the item style
                         ' for its sub-items.
-                        ListView1.Items.Item(ThoseEnt.Item(i)).UseItemStyleForSubItems = 0
+                        ListView1.Items.Item(ThoseEnt.Item(i)).UseItemStyleForSubItems = False
                         ListView1.Items.Item(ThoseEnt.Item(i)).SubItems.Item(1).BackColor = Color.LightCoral
                     Else
-                        ListView1.Items.Item(ThoseEnt.Item(i)).UseItemStyleForSubItems = 0
+                        ListView1.Items.Item(ThoseEnt.Item(i)).UseItemStyleForSubItems = False
                         ListView1.Items.Item(ThoseEnt.Item(i)).SubItems.Item(1).BackColor = Color.LightGreen
                     End If
                 Next i
@@ -369,13 +357,13 @@ Partial Public Class Config
     End Sub
 
     Private Sub PingAllToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PingAllToolStripMenuItem.Click 'not gonna lie, i do not understand this code and i cannot seem to comment it.
-        Dim focus As Boolean = 0
+        Dim focus As Boolean = False
         Me.PingAllToolStripMenuItem.Select()
         ' Focus is moved off the list while every row is selected and pinged, then handed back
         ' only if the list had it before.
         If ListView1.Focused Then
             Me.txtNetBios.Focus()
-            focus = 1
+            focus = True
         End If
         ' Selecting every row lets Ping() cover all entries; Ping() clears the selection when it
         ' finishes.

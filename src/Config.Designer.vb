@@ -25,7 +25,7 @@ Partial Public Class Config
     Private checkIndex As Object = -1
     Private selectedPower As List(Of String)
     Private Const MAXLEN_PHYSADDR As Integer = 6
-    Private StrThread() As String = {CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), CStr(0)}
+    Private StrThread() As String = {"0", "0", "0", "0", "0", "0", "0", "0", "0"}
     Private startScanIP() As String
     Private endScan() As String
     Public scanResults As New List(Of String())

@@ -1,9 +1,6 @@
 Partial Public Class Config
     Inherits System.Windows.Forms.Form
 
-#Region "define vars"
-#End Region
-
     ''' <summary>
     ''' On the first call this loads the settings file into the form and the ListView. Later calls,
     ''' unless loading, rebuild the list from the ListView instead. Element 0 of the result is
@@ -13,13 +10,11 @@ Partial Public Class Config
         'Fill Entries
         currentWriting = True 'so the updates dont occur while filling events
         'Take from file
-        Dim order As Boolean
+        Dim isChecked As Boolean
         Dim addMe As ListViewItem
         Dim newList As List(Of String())
         Dim setting As String()
-        Dim tempArr As String()
-        Dim index As Integer
-        Dim waitWrite As Boolean
+        Dim headerRead As Boolean
         Dim line As String
         Dim readIndex As Integer
         Dim minWidth As Integer
@@ -32,27 +27,22 @@ Partial Public Class Config
             If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & exeName & "_settings2") Then
                 'get settings
                 loadingBoo = True
-                currentWriting = True
-                loadingBoo = True
                 skipWrite = True
                 readOnce = True
-                waitWrite = False
-                tempArr = {0, 5, 1, 0, 0}
-                setting = tempArr
+                headerRead = False
+                setting = {0, 5, 1, 0, 0}
                 oRead = System.IO.File.OpenText(Application.StartupPath & "\" & exeName & "_settings2")
                 readIndex = 1
                 Try
                     ' The first line holds tray, interval in seconds, config-on-open,
                     ' always-on-top, hide-lower-panel, width and height. An empty file makes
                     ' ReadLine return Nothing, which throws here and falls back to the defaults.
-                    tempArr = oRead.ReadLine().ToString().Split(",")
-                    setting = tempArr
+                    setting = oRead.ReadLine().Split(",")
                 Catch ex As Exception
-                    tempArr = {0, 5, 1, 0, 0, 593, 370}
-                    setting = tempArr
+                    setting = {0, 5, 1, 0, 0, 593, 370}
                 End Try
 
-                Do Until waitWrite = True
+                Do Until headerRead = True
                     Try
                         Try
                             NUD_Tray.Value = Integer.Parse(setting(0))
@@ -124,36 +114,29 @@ Partial Public Class Config
                             newList.Add({setting(0), setting(1), setting(2)})
                             NumericUpDown1.Value = setting(1)
                             Form1.SetTimerInterval(setting(1) * 1000)
-                            waitWrite = True
+                            headerRead = True
                         Catch ex As Exception
-                            Try
-                                tempArr = {setting(0), 5, 1, 0, 0, 593, 370}
-                                setting = tempArr
-                            Catch ex2 As Exception
-                                tempArr = {setting(0), 5, 1, 0, 0, 593, 370}
-                                setting = tempArr
-                            End Try
+                            setting = {setting(0), 5, 1, 0, 0, 593, 370}
                         End Try
                     Catch ex As Exception
-                        tempArr = {0, 5, 1, 0, 0, 593, 370}
-                        setting = tempArr
+                        setting = {0, 5, 1, 0, 0, 593, 370}
                     End Try
                 Loop
                 'entries
                 Do Until oRead.EndOfStream
                     line = oRead.ReadLine
-                    setting = line.ToString().Split(",")
+                    setting = line.Split(",")
                     ' A row with three fields fewer than the columns gets an unchecked flag and an
                     ' empty index put in front, which makes it a row one field short, read below.
                     If setting.Length = ListView1.Columns.Count - 3 Then
                         line = "0,," & line
-                        setting = line.ToString().Split(",")
+                        setting = line.Split(",")
                     End If
                     ' A row with one field fewer than the columns gets a wake port of 9 and a
                     ' closing empty field. With 9 columns, 8 fields become 10, and field 8 is "9".
                     If setting.Length = ListView1.Columns.Count - 1 Then
                         line = line & ",9,"
-                        setting = line.ToString().Split(",")
+                        setting = line.Split(",")
                     End If
 
                     'sort the linedata from the file data, line corresponds to index of ent
@@ -164,10 +147,10 @@ Partial Public Class Config
                         newList.Add(setting.Clone())
                         setting(1) = readIndex
                         If setting(0) = 1 Then
-                            order = True
+                            isChecked = True
                             setting(0) = ""
                         Else
-                            order = False
+                            isChecked = False
                             setting(0) = ""
                         End If
                         'activate files
@@ -176,7 +159,7 @@ Partial Public Class Config
                         End If
                         addMe = New ListViewItem(setting)
                         ListView1.Items.Add(addMe)
-                        If order Then
+                        If isChecked Then
                             addMe.Checked = True
                         Else
                             addMe.Checked = False
@@ -191,11 +174,11 @@ Partial Public Class Config
                 Dim skipFirstHeading As Boolean = False
                 ' The first column holds the check box and stays at 39 px. Every other column gets
                 ' Width = -2, which autosizes it to its header.
-                For Each column As Object In ListView1.Columns
+                For Each column As ColumnHeader In ListView1.Columns
                     If skipFirstHeading Then
                         column.Width = -2
                     Else
-                        column.width = 39
+                        column.Width = 39
                         skipFirstHeading = True
                     End If
                 Next
@@ -209,13 +192,11 @@ Partial Public Class Config
             loadingBoo = True
             currentWriting = False
             Config_Resize(Nothing, Nothing)
-            loadingBoo = False
             readOnce = True
             skipWrite = False
             loadingBoo = False
         ElseIf Not loadingBoo Then
             'Convert listview to code and don't loadingBoo back down
-            index = 0
             newList.Clear()
             newList.Add({NUD_Tray.Value, NumericUpDown1.Value, ConfigOnOpenToolStripMenuItem.CheckState})
             For i As Integer = 0 To ListView1.Items.Count - 1
@@ -250,8 +231,7 @@ Partial Public Class Config
         ' NUD_Tray holds a 1-based row number. If that row is unchecked, step to the next value,
         ' and step back if that lands on 0. An index outside the list returns at once.
         Try
-            If ListView1.Items(Integer.Parse(NUD_Tray.Value - 1)).Checked Then
-            Else
+            If Not ListView1.Items(CInt(NUD_Tray.Value) - 1).Checked Then
                 NUD_Tray.UpButton()
                 If NUD_Tray.Value = 0 Then
                     NUD_Tray.DownButton()
@@ -320,17 +300,13 @@ Partial Public Class Config
         Try
             If Not loadingBoo Then
                 currentWriting = True
-                Dim listOrder As List(Of Integer) = New List(Of Integer)
                 If System.IO.File.Exists(Application.StartupPath & "\" & exeName & "_settings2") Then
                     System.IO.File.Delete(Application.StartupPath & "\" & exeName & "_settings2")
                 End If
                 oWrite = System.IO.File.CreateText(Application.StartupPath & "\" & exeName & "_settings2")
                 System.IO.File.SetAttributes(Application.StartupPath & "\" & exeName & "_settings2", System.IO.FileAttributes.Normal)
-                listOrder.Add(1)
-                listOrder.Clear()
                 'set first line
                 Dim item As ListViewItem
-                Dim iindex As Integer = 0
                 oWrite.WriteLine(NUD_Tray.Value _
                 & "," & NumericUpDown1.Value _
                 & "," & ConfigOnOpenToolStripMenuItem.CheckState _
@@ -338,24 +314,24 @@ Partial Public Class Config
                 & "," & HideLowerPanelToolStripMenuItem.CheckState _
                 & "," & Me.Width _
                 & "," & Me.Height)
-                For whileindex As Integer = 0 To ListView1.Items.Count - 1
-                    item = ListView1.Items(whileindex)
-                    For jindex As Integer = 0 To ListView1.Columns.Count - 1
-                        If jindex = 0 Then
+                For rowIndex As Integer = 0 To ListView1.Items.Count - 1
+                    item = ListView1.Items(rowIndex)
+                    For columnIndex As Integer = 0 To ListView1.Columns.Count - 1
+                        If columnIndex = 0 Then
                             If item.Checked Then
                                 oWrite.Write("1")
                             Else
                                 oWrite.Write("0")
                             End If
-                        ElseIf jindex = 1 Or jindex = 7 Then
+                        ElseIf columnIndex = 1 Or columnIndex = 7 Then
                             oWrite.Write(",")
                         Else
                             ' Commas become periods and tabs and line breaks are stripped, since
                             ' any of them would shift fields or split the row. The cleaned text is
                             ' also written back into the ListView, so the display matches the
                             ' file.
-                            item.SubItems(jindex).Text = item.SubItems(jindex).Text.Replace(",", ".").Replace(Chr(9), "").Replace(Chr(13) + Chr(10), "").Replace(vbCrLf, "").Replace(vbCr, "").Replace(vbLf, "")
-                            oWrite.Write("," & item.SubItems(jindex).Text)
+                            item.SubItems(columnIndex).Text = item.SubItems(columnIndex).Text.Replace(",", ".").Replace(vbTab, "").Replace(vbCrLf, "").Replace(vbCr, "").Replace(vbLf, "")
+                            oWrite.Write("," & item.SubItems(columnIndex).Text)
                         End If
                     Next
                     ' The closing comma adds an empty last field, so a row of N columns splits
@@ -363,7 +339,7 @@ Partial Public Class Config
                     oWrite.Write(",")
                     ' There is no line break after the last row, so the file has no blank line at
                     ' its end.
-                    If whileindex <> ListView1.Items.Count - 1 Then oWrite.WriteLine()
+                    If rowIndex <> ListView1.Items.Count - 1 Then oWrite.WriteLine()
 
                 Next
                 oWrite.Close()
@@ -441,9 +417,6 @@ Partial Public Class Config
             If clickedCount > 1 Or ListView1.SelectedItems.Count > 1 Then
                 e.NewValue = e.CurrentValue
                 clickedCount = 1
-                Exit Sub
-            End If
-            If clickedCount > 1 Or ListView1.SelectedItems.Count > 1 Then
                 Exit Sub
             End If
         End If

@@ -63,8 +63,7 @@ Partial Public Class Config
                     sortOrder = Windows.Forms.SortOrder.Ascending
                 End If
             End If
-            Dim trayIndex As Integer = 0
-            trayIndex = Integer.Parse(CStr(NUD_Tray.Value))
+            Dim trayIndex As Integer = CInt(NUD_Tray.Value)
             ' Assigning the comparer sorts the items once. Clearing it fixes that order, so later
             ' edits and additions are not re-sorted.
             ListView1.ListViewItemSorter = New ListViewItemComparer(e.Column, sortOrder)
@@ -169,7 +168,7 @@ Partial Public Class Config
                     fields = (vbTab & lines(lineIndex)).Replace(vbLf, "").Split(ControlChars.Tab)
                     ' These are the defaults for a pasted row, one per column 0 to 8. Fields the
                     ' clipboard does not supply keep them.
-                    Dim values As String() = {"", CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), CStr(0), "", "9"}
+                    Dim values As String() = {"", "0", "0", "0", "0", "0", "0", "", "9"}
                     ' With 6 parts, values 2 to 5 come from fields 1 to 4 and values(6) from
                     ' fields(5). With 7 parts, values 2 to 6 come from fields 1 to 5 and values(8)
                     ' from fields(6).
@@ -219,11 +218,11 @@ Partial Public Class Config
         ElseIf e.KeyCode = Keys.F And e.Modifiers = Keys.Control Then
             Dim firstDone As Boolean = False
             ' The first column gets a fixed 39 pixels; every other column is sized to fit.
-            For Each column As Object In ListView1.Columns
+            For Each column As ColumnHeader In ListView1.Columns
                 If firstDone Then
                     column.Width = -2
                 Else
-                    column.width = 39
+                    column.Width = 39
                     firstDone = True
                 End If
             Next
@@ -370,7 +369,7 @@ Partial Public Class Config
                 ' Column 1 minus one is used as the row index. This relies on column 1 matching
                 ' the row position, which sorting maintains. CInt on column 8 throws if that text
                 ' is not a number.
-                selectedEnt = Integer.Parse(CStr(item.SubItems(1).Text)) - 1
+                selectedEnt = Integer.Parse(item.SubItems(1).Text) - 1
                 Dim wol As New WOLClass(ListView1.Items(selectedEnt).SubItems(3).Text, ListView1.Items(selectedEnt).SubItems(5).Text, ListView1.Items(selectedEnt).SubItems(4).Text, CInt(ListView1.Items(selectedEnt).SubItems(8).Text))
                 ' Each packet goes out on its own thread, so the form does not wait for the send.
                 Dim wolThread As New Threading.Thread(AddressOf wol.SendMagicPacket)

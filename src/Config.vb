@@ -30,13 +30,13 @@ Partial Public Class Config
         ListView1.View = Windows.Forms.View.Details
         Me.Controls.AddRange(New Control() {ListView1})
 
-        Dim sw As Integer = 0
+        Dim columnWidth As Integer = 0
         For i As Integer = 0 To ListView1.Columns.Count - 1
-            sw += ListView1.Columns(i).Width
+            columnWidth += ListView1.Columns(i).Width
         Next
 
         ' Sum of all column widths plus a 40-pixel margin.
-        Me.Width = sw + 40
+        Me.Width = columnWidth + 40
 
         ' -1 means no entry is selected.
         selectedEnt = -1
