@@ -106,8 +106,7 @@ Public Class Form1
         If My.Computer.FileSystem.FileExists(Application.StartupPath & "\" & exeName & "_settings2") Then
             Try
                 oRead = File.OpenText(Application.StartupPath & "\" & exeName & "_settings2")
-                Dim templen As Integer = 1
-                tempEntries = oRead.ReadLine.ToString.Split(",")
+                tempEntries = oRead.ReadLine.Split(",")
                 oRead.Close()
                 ' A first line with as many fields as the ListView has columns looks like an entry
                 ' row. updateFile then moves the last line to the top, where setPingMenuItems
@@ -200,7 +199,6 @@ Public Class Form1
         ' on that basis.
         fileIn.RemoveAt(0)
         numberEntries = fileIn.Count
-        visibleEntries.Add(1)
         visibleEntries.Clear()
         ' visibleEntries holds fileIn indexes in file order. Position i is tray slot i + 1, and it
         ' is also result i from the pinger.
@@ -319,12 +317,11 @@ Public Class Form1
         trayDefault = tray
     End Sub
     ''' <summary>
-    ''' Change(-1, -1) is Timeout.Infinite for both values and stops the timer until startTimer
-    ''' runs.
+    ''' Timeout.Infinite for both values stops the timer until startTimer runs.
     ''' </summary>
     Sub pauseTimer()
 
-        Timer1.Change(-1, -1)
+        Timer1.Change(Timeout.Infinite, Timeout.Infinite)
         pinger.setTimer(0)
 
     End Sub
@@ -347,12 +344,7 @@ Public Class Form1
         pinger.setTimer(timerInt)
     End Sub
     Public Function getTimerInterval() As Integer
-        Try
-            Return timerInterval
-        Catch ex As Exception
-            Return 0
-        End Try
-
+        Return timerInterval
     End Function
 #End Region
 #Region "Context Menu"
@@ -502,8 +494,6 @@ Public Class Form1
                     pinger.setTimer(timerInterval)
                     pinger.Loops()
                     rebuildThreads = False
-                    tempList.Clear()
-                    tempList = Nothing
 
                 Catch ex As Exception
                     ' Left set so the next Tick tries the rebuild again.
@@ -703,8 +693,6 @@ Public Class Form1
 
 
         Catch ex As Exception
-
-        Finally
 
         End Try
 
