@@ -66,9 +66,7 @@ Public Class WOLClass
             'Put the first 6 bytes in the magic packet (the "FFFFFFFFFFFF" section) 
             'This is a string of 6 ff characters.
             For intHex = 0 To 5
-                ' The string "&HFF" is converted implicitly to the Byte 255, because VB numeric
-                ' conversion accepts the &H prefix.
-                byteToSend(intHex) = "&HFF"
+                byteToSend(intHex) = &HFF
             Next
 
             'Get ready to loop for the second half of the MAC address stuff (ie. the f0123456 789a) 
@@ -83,8 +81,9 @@ Public Class WOLClass
             End If
             Dim intPacketPos As Integer = 6
             For intHex = 1 To 16
-                ' Each two-digit pair becomes one byte the same way. A non-hex pair throws, the
-                ' outer Catch swallows it, and nothing is sent.
+                ' Each two-digit pair becomes one byte: the string "&H.." converts implicitly, as VB
+                ' numeric conversion accepts the &H prefix. A non-hex pair throws, the outer Catch
+                ' swallows it, and nothing is sent.
                 byteToSend(intPacketPos) = "&H" & strHWAddress.Substring(0, 2)
                 byteToSend(intPacketPos + 1) = "&H" & strHWAddress.Substring(2, 2)
                 byteToSend(intPacketPos + 2) = "&H" & strHWAddress.Substring(4, 2)
@@ -103,8 +102,6 @@ Public Class WOLClass
             End Try
             If strTarget = String.Empty Then Exit Sub
 
-            Dim subnetNums() As String = strSubnetMask.Split(".")
-
             'Calculate broadcast address based on subnet mask and IP address.
             Try
                 strBroadcast = CalculateBroadCastAddress(strIP, strLanSubnet)
@@ -113,8 +110,6 @@ Public Class WOLClass
                 ' it.
                 strBroadcast = CalculateBroadCastAddress(ipAddress, strLanSubnet)
             End Try
-
-            strTarget = strIP
 
             Try
                 'Send magic packet to the broadcast address first and then
@@ -142,10 +137,8 @@ Public Class WOLClass
         'Broadcast address starts with the ip address of the local machine/network.
         'So we need to set the starting broadcast address to this initially and 
         'then figure out what the actual broadcast address should be based on this IP Address.
-        currentIP = currentIP.ToString
         ' The IP and the mask must both have four octets, or the loop below throws.
         Dim octets As String() = currentIP.Split(".")
-        ipNetMask = ipNetMask.ToString
         Dim subnetMaskOctets As String() = ipNetMask.Split(".")
         Dim ipOctetNumber As Integer
         Dim CalculatedAddressParts As New ArrayList
