@@ -4,7 +4,6 @@ Friend Class ListViewItemComparer
     Implements System.Collections.IComparer
 
     Private col As Integer
-    Private count As Integer = 0
     Private order As SortOrder
 
     Public Sub New()
