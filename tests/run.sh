@@ -35,5 +35,10 @@ printf '127.0.0.1 localhost\n10.77.0.2 hostone\n10.77.0.3 hosttwo\n' > /etc/netn
 export MONO_IOMAP=all LD_LIBRARY_PATH="$root/stubs" PATH="$root/stubs:$PATH"
 export PING_STUB_LOG=${PING_STUB_LOG:-$(mktemp)}
 bin="$root/tests/Ping.Tests/bin/Debug/net48"
-ip netns exec pingtest timeout 1200 xvfb-run -a -s "-screen 0 1024x768x24" \
-    mono --debug "$bin/xunit.console.exe" "$bin/Ping.Tests.dll" -noappdomain -parallel none "$@"
+run() {
+    ip netns exec pingtest timeout -k 10 600 xvfb-run -a -s "-screen 0 1024x768x24" \
+        mono --debug "$bin/xunit.console.exe" "$bin/Ping.Tests.dll" -noappdomain -parallel none "$@"
+}
+# Mono's libgdiplus now and then dies of a heap fault in fontconfig as the first form is made (about
+# one run in ten here). A run ended by a signal or the time limit, not by a failed test, runs once more.
+run "$@" || { rc=$?; [ "$rc" -ge 124 ] || exit "$rc"; echo "test runner ended with $rc; running again"; run "$@"; }
